@@ -1,0 +1,54 @@
+Imports System.IO
+Imports System.Security.Cryptography
+
+Public Class Crypt_class
+    Dim msModuleName As String = "modCrypt"
+
+
+    Public Function EncryptData(ByVal plaintext As String) As String
+        Dim plaintextBytes() As Byte = System.Text.Encoding.Unicode.GetBytes(plaintext)
+        Dim ms As New System.IO.MemoryStream
+        Dim encStream As New CryptoStream(ms, TripleDes.CreateEncryptor(), System.Security.Cryptography.CryptoStreamMode.Write)
+
+        encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
+        encStream.FlushFinalBlock()
+
+        Return Convert.ToBase64String(ms.ToArray)
+    End Function
+    ' Gets encrypted data, returns plain text data
+
+    Public Function DecryptData(ByVal encryptedtext As String) As String
+        Dim encryptedBytes() As Byte = Convert.FromBase64String(encryptedtext)
+        Dim ms As New System.IO.MemoryStream
+        Dim decStream As New CryptoStream(ms, TripleDes.CreateDecryptor(), System.Security.Cryptography.CryptoStreamMode.Write)
+
+        decStream.Write(encryptedBytes, 0, encryptedBytes.Length)
+        decStream.FlushFinalBlock()
+
+        Return System.Text.Encoding.Unicode.GetString(ms.ToArray)
+    End Function
+
+    Private Function TruncateHash(
+    ByVal key As String,
+    ByVal length As Integer) As Byte()
+
+        Dim sha1 As New System.Security.Cryptography.SHA1CryptoServiceProvider
+
+        ' Hash the key 
+        Dim keyBytes() As Byte =
+        System.Text.Encoding.Unicode.GetBytes(key)
+        Dim hash() As Byte = sha1.ComputeHash(keyBytes)
+
+        ' Truncate or pad the hash 
+        ReDim Preserve hash(length - 1)
+        Return hash
+    End Function
+    Dim TripleDes As New System.Security.Cryptography.TripleDESCryptoServiceProvider
+    Sub New(ByVal key As String)
+        ' Initialize the crypto provider.
+        TripleDes.Key = TruncateHash(key,
+         TripleDes.KeySize \ 8)
+        TripleDes.IV = TruncateHash("", TripleDes.BlockSize \ 8)
+    End Sub
+
+End Class
