@@ -371,7 +371,7 @@ Public Class frmScheduledVMs
                                 sTargetFolder = oRow.Item("TargetFolder").ToString
                                 sMirrorTarget = oRow.Item("MirrorTarget").ToString
 
-                                MyMirror.AddVmToMirror(myVM.LogIDLocal, lLogID, sTargetFolder, sMirrorTarget, myVM.BackupFileOnHD, CInt(oRow.Item("CopiesToKeep")), CStr(oRow.Item("VmName")))
+                                If CBool(oRow.Item("DoMirror")) Then MyMirror.AddVmToMirror(myVM.LogIDLocal, lLogID, sTargetFolder, sMirrorTarget, myVM.BackupFileOnHD, CInt(oRow.Item("CopiesToKeep")), CStr(oRow.Item("VmName")))
 
                             End If
 
