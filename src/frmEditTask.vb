@@ -523,7 +523,7 @@ Public Class frmEditTask
                 ' Only the first selected VM is backed up, even when several rows are selected.
                 Dim iVmIDID As Long = MakeZeroIfNull(lstVmToBackup.SelectedItems(0).SubItems(0).Text, "")
                 Dim obj As New ScheduledTask(iTask)
-                obj.ExecuteBackupNow(iVmIDID, 0)
+                obj.ExecuteBackupNow("", iVmIDID)
                 WriteTextToFile(obj.ReturnedText, gsLogFile, False)
                 obj = Nothing
             End If

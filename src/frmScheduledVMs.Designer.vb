@@ -53,6 +53,7 @@ Partial Class frmScheduledVMs
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmdSettings = New System.Windows.Forms.ToolStripButton()
         Me.cmdLogs = New System.Windows.Forms.ToolStripButton()
+        Me.cmdVmView = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel()
         Me.cmdStartBackupAt = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
@@ -214,7 +215,7 @@ Partial Class frmScheduledVMs
         'ToolStrip1
         '
         Me.ToolStrip1.Dock = System.Windows.Forms.DockStyle.None
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdAddNew, Me.ToolStripSeparator4, Me.cmdEdit, Me.ToolStripSeparator1, Me.cmdDelete, Me.ToolStripSeparator2, Me.ToolStripButton1, Me.ToolStripSeparator3, Me.cmdUpdate, Me.cmdLogs, Me.cmdSettings, Me.ToolStripLabel1, Me.cmdStartBackupAt, Me.ToolStripSeparator9, Me.ToolStripLabel2, Me.ToolStripLabel3, Me.cmdSiteName, Me.ToolStripSeparator8, Me.ToolStripLabel4})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdAddNew, Me.ToolStripSeparator4, Me.cmdEdit, Me.ToolStripSeparator1, Me.cmdDelete, Me.ToolStripSeparator2, Me.ToolStripButton1, Me.ToolStripSeparator3, Me.cmdUpdate, Me.cmdLogs, Me.cmdVmView, Me.cmdSettings, Me.ToolStripLabel1, Me.cmdStartBackupAt, Me.ToolStripSeparator9, Me.ToolStripLabel2, Me.ToolStripLabel3, Me.cmdSiteName, Me.ToolStripSeparator8, Me.ToolStripLabel4})
         Me.ToolStrip1.Location = New System.Drawing.Point(3, 0)
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Size = New System.Drawing.Size(848, 25)
@@ -296,6 +297,14 @@ Partial Class frmScheduledVMs
         Me.cmdLogs.Size = New System.Drawing.Size(94, 22)
         Me.cmdLogs.Text = "Backup Logs"
         Me.cmdLogs.ToolTipText = "Delete Selected Items"
+        '
+        'cmdVmView
+        '
+        Me.cmdVmView.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
+        Me.cmdVmView.Name = "cmdVmView"
+        Me.cmdVmView.Size = New System.Drawing.Size(57, 22)
+        Me.cmdVmView.Text = "VM View"
+        Me.cmdVmView.ToolTipText = "VMs of the enabled tasks"
         '
         'ToolStripLabel1
         '
@@ -623,6 +632,7 @@ Partial Class frmScheduledVMs
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmdSettings As System.Windows.Forms.ToolStripButton
     Friend WithEvents cmdLogs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdVmView As System.Windows.Forms.ToolStripButton
     Friend WithEvents TimerSchedule As System.Windows.Forms.Timer
     Friend WithEvents TimerService As System.Windows.Forms.Timer
     Friend WithEvents Panel1 As System.Windows.Forms.Panel

@@ -243,6 +243,11 @@ Public Class frmScheduledVMs
         frmLogs.BringToFront()
     End Sub
 
+    Private Sub cmdVmView_Click(sender As Object, e As EventArgs) Handles cmdVmView.Click
+        frmVmView.Show()
+        frmVmView.BringToFront()
+    End Sub
+
     Private Sub SetStatus(ByVal sText As String)
         Try
             lblStatus.Text = sText
