@@ -3,7 +3,7 @@
 CREATE TABLE tblTasks (
     ID INTEGER PRIMARY KEY AUTOINCREMENT,
     Enabled YESNO,
-    TaskName TEXT,
+    TaskName TEXT COLLATE NOCASE,
     RunON TEXT,
     RunEvery TEXT,
     RunAt TEXT,
@@ -18,7 +18,7 @@ CREATE TABLE tblTasks (
 CREATE TABLE tblVMs (
     ID INTEGER PRIMARY KEY AUTOINCREMENT,
     tblTasks_ID INTEGER,
-    VMName TEXT,
+    VMName TEXT COLLATE NOCASE,
     AutoDelete TEXT,
     CompressionLevel INTEGER,
     DisableQuiesce YESNO,

@@ -85,6 +85,7 @@ Public Class frmEditVM
             ResetForm()
 
             lblID.Text = ID
+            lblSubID.Text = TaskID
             ' Cleared so a reused instance does not report an earlier save; only a successful save
             ' in cmdSave_Click sets it True.
             mbOK = False
