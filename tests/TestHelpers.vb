@@ -15,6 +15,7 @@ Public Class TestEnvironment
         If Directory.Exists(WorkFolder) Then Directory.Delete(WorkFolder, True)
         Directory.CreateDirectory(Path.Combine(WorkFolder, "downloads"))
         Environment.SetEnvironmentVariable("SERVICE_REGISTRY", Path.Combine(WorkFolder, "services"))
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & WebPort)
         Dim sServer As String = Path.GetFullPath(Path.Combine(ProgramFolder, "..", "..", "..", "..", "stubs", "webserver.py"))
         moWebServer = Process.Start("python3", String.Format("""{0}"" {1} ""{2}"" ""{3}""", sServer, WebPort, Path.Combine(WorkFolder, "report.db"), Path.Combine(WorkFolder, "downloads")))
         Threading.Thread.Sleep(1000)
