@@ -52,7 +52,7 @@ Public Class frmEditTask
                     TextToCheck(myReader.Item("RunON"))
                     cboRunEveryWeek.Text = myReader.Item("RunEvery").ToString
                     dpRunAt.Text = myReader.Item("RunAt").ToString
-                    dpStaringOn.Text = myReader.Item("StartingOn").ToString
+                    dpStaringOn.Value = CDate(myReader.Item("StartingOn"))
                     lblNextRun.Text = myReader.Item("NextRunDate").ToString
                     lblLastRun.Text = myReader.Item("LastRunDate").ToString
                 Loop
@@ -79,7 +79,7 @@ Public Class frmEditTask
             txtTaskName.Text = ""
             cboRunEveryWeek.Text = 1
             dpRunAt.Text = Format(Now, "HH:mm")
-            dpStaringOn.Text = Now
+            dpStaringOn.Value = Now
             ' Placeholder dates; SaveTheForm substitutes the same value when a label is blank.
             lblNextRun.Text = "1970-01-01 00:00:00"
             lblLastRun.Text = "1970-01-01 00:00:00"

@@ -149,9 +149,15 @@ Namespace Global.System.Data.OleDb
             Return False
         End Function
 
+        ''' <summary>
+        ''' Date columns read back as dates from any date text the program stored in them, as with
+        ''' Access.
+        ''' </summary>
         Default Public ReadOnly Property Item(sName As String) As Object
             Get
-                Return moReader(moReader.GetOrdinal(sName))
+                Dim i As Integer = moReader.GetOrdinal(sName)
+                If moReader.IsDBNull(i) OrElse moReader.GetDataTypeName(i) <> "DATETIME" Then Return moReader(i)
+                Return CDate(moReader.GetString(i))
             End Get
         End Property
     End Class

@@ -32,11 +32,7 @@ Public Class ServiceTests
                                                       PumpUntil(Function() d.lblServiceStatus.Text = sExpected, 10)
                                                       asLabels.Add(d.lblServiceStatus.Text)
                                                   End Sub
-                                      Dim oPage As Control = d.cmdServiceInstall
-                                      Do Until TypeOf oPage Is TabPage
-                                          oPage = oPage.Parent
-                                      Loop
-                                      d.TabControl1.SelectedTab = oPage
+                                      ShowTabOf(d.cmdServiceInstall)
                                       d.rbServiceInstallAsUser.Checked = True
                                       d.txtServiceUser.Text = "backup"
                                       d.txtServicePassword.Text = "secret"

@@ -58,6 +58,7 @@ Public Class SettingsTests
     Public Sub MakeVeeamZipPs1WritesTheScriptAndSavesItsPath()
         Dim sScript As String = WorkFolder & "\made.ps1"
         InSettings(Sub(d)
+                       ShowTabOf(d.cmdMakeVeeamZipPs1Script)
                        d.txtVeeamZipPs1.Text = sScript
                        AnswerBox("Cancel")
                        d.cmdMakeVeeamZipPs1Script.PerformClick()

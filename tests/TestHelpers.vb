@@ -23,7 +23,7 @@ Public Class TestEnvironment
 
     <OneTimeTearDown>
     Public Sub StopServers()
-        moWebServer.Kill()
+        If Not moWebServer.HasExited Then moWebServer.Kill()
     End Sub
 End Class
 
@@ -117,11 +117,23 @@ Public Module TestData
     ''' typing sInput into its text box when one is given.
     ''' </summary>
     Public Sub AnswerBox(sButton As String, Optional sInput As String = Nothing)
-        WhenShown(Function(f) Not f.GetType().Namespace.StartsWith("VeeamScheduler"),
+        Dim FindButton = Function(f As Form) AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = sButton)
+        WhenShown(Function(f) Not f.GetType().Namespace.StartsWith("VeeamScheduler") AndAlso FindButton(f) IsNot Nothing,
                   Sub(f)
                       If sInput IsNot Nothing Then AllControls(f).OfType(Of TextBox)().First().Text = sInput
-                      AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
+                      FindButton(f).PerformClick()
                   End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Brings the tab page that holds the control to the front, as a user does before a click.
+    ''' </summary>
+    Public Sub ShowTabOf(oControl As Control)
+        Dim oPage As Control = oControl
+        Do Until TypeOf oPage Is TabPage
+            oPage = oPage.Parent
+        Loop
+        CType(oPage.Parent, TabControl).SelectedTab = oPage
     End Sub
 
     Public Function AllControls(oParent As Control) As IEnumerable(Of Control)
