@@ -84,6 +84,10 @@ Public Class BackupTests
         Assert.IsFalse(Directory.Exists(Path.Combine(msTargets, "mirror")))
         Assert.AreEqual("Mirror Pending", Query("SELECT Status FROM tblVMs WHERE VMName = 'db01'").Rows(0)(0))
         Assert.AreEqual("Successful", ServerEntries("Head Office_db01").Rows(0)("BackupResult"))
+
+        f.BackupThisVMRightNowToolStripMenuItem.PerformClick()
+        Assert.AreEqual(2, Logs().Rows.Count)
+        Assert.AreEqual(1, Query("SELECT ID FROM tblSites WHERE SiteName = 'Head Office_db01'", Path.Combine(WorkFolder, "report.db")).Rows.Count)
     End Sub
 
     <Test>
@@ -94,6 +98,17 @@ Public Class BackupTests
         oBackup.ExecuteBackupNow("", 0, 0, 0)
         Assert.IsFalse(oBackup.BackupWorked)
         StringAssert.Contains("not valid", Logs().Rows(0)("BackupResult"))
+    End Sub
+
+    <Test>
+    Public Sub AnUnreachableReportingServerIsLoggedAndTheBackupGoesOn()
+        WriteSettings("BackupAt=23:59:58", "gsWebServiceServer=http://127.0.0.1:9/", "gsVeeamZipPs1Path=" & ProgramFolder & "\VeeamZip.ps1")
+        AddVm("web01", Path.Combine(msTargets, "web01"))
+        Dim f = MainForm()
+        f.ListView1.Items(0).Selected = True
+        f.BackupThisVMRightNowToolStripMenuItem.PerformClick()
+        Assert.AreEqual(True, Logs().Rows(0)("Success"))
+        StringAssert.Contains("Routine: RESTInsert", ErrorLog())
     End Sub
 
     <Test>

@@ -67,6 +67,24 @@ Public Class MainWindowTests
     End Sub
 
     <Test>
+    Public Sub AMirrorTargetIsRequiredOnlyWhenMirroring()
+        Dim f = MainForm()
+        Dim asColors As New List(Of String)
+        WhenShown(Of frmVMEditor)(Sub(d)
+                                      d.txtVmName.Text = "web01"
+                                      d.txtTargetFolder.Text = "/backups/web01"
+                                      d.rbMirrorYes.Checked = True
+                                      d.cmdSave.PerformClick()
+                                      asColors.Add(d.txtMirror.BackColor.Name)
+                                      d.rbMirrorNo.Checked = True
+                                      d.cmdSave.PerformClick()
+                                  End Sub)
+        f.cmdAddNew.PerformClick()
+        Assert.AreEqual({"LightPink"}, asColors.ToArray())
+        Assert.AreEqual(False, Query("SELECT DoMirror FROM tblVMs").Rows(0)(0))
+    End Sub
+
+    <Test>
     Public Sub EditChangesTheSelectedVm()
         AddVm("web01", Path.Combine(WorkFolder, "t1"), sMirror:=Path.Combine(WorkFolder, "m1"))
         Dim f = MainForm()
