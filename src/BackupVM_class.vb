@@ -182,7 +182,7 @@ Public Class BackupVM_class
         Dim dt As DataTable = ds.Tables.Add("LastDialed")
         dt.Columns.Add("FileName")
         dt.Columns.Add("FileSize")
-        dt.Columns.Add("FileDate")
+        dt.Columns.Add("FileDate", GetType(Date))
         Try
             Dim diSource As DirectoryInfo
             Dim diFile As FileInfo

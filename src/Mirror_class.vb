@@ -100,7 +100,7 @@ Public Class Mirror_class
         CleanUpOldFilesFirst = False
         dt.Columns.Add("FileName")
         dt.Columns.Add("FileSize")
-        dt.Columns.Add("FileDate")
+        dt.Columns.Add("FileDate", GetType(Date))
         Try
             Dim diSource As DirectoryInfo
             Dim diFile As FileInfo

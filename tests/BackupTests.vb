@@ -31,11 +31,17 @@ Public Class BackupTests
     <Test>
     Public Sub BackupAtTheSetTimeBacksUpPrunesLogsAndMirrors()
         Dim sWeb As String = Path.Combine(msTargets, "web01")
+        Dim sMirror As String = Path.Combine(msTargets, "mirror")
         AddVm("web01", sWeb, iKeep:=2, iOrder:=2)
-        AddVm("db01", Path.Combine(msTargets, "db01"), iKeep:=2, sMirror:=Path.Combine(msTargets, "mirror"), iOrder:=1)
+        AddVm("db01", Path.Combine(msTargets, "db01"), iKeep:=2, sMirror:=sMirror, iOrder:=1)
         AddVm("ghost", Path.Combine(msTargets, "ghost"), iKeep:=1, iOrder:=3)
-        File.WriteAllText(Path.Combine(sWeb, "web01-old1.vbk"), "old")
-        File.WriteAllText(Path.Combine(sWeb, "web01-old2.vbk"), "old")
+        Directory.CreateDirectory(sMirror)
+        For Each sOld As String In {Path.Combine(sWeb, "web01-old"), Path.Combine(sMirror, "db01-old")}
+            File.WriteAllText(sOld & "1.vbk", "old")
+            File.SetLastWriteTime(sOld & "1.vbk", #12/20/2025#)
+            File.WriteAllText(sOld & "2.vbk", "old")
+            File.SetLastWriteTime(sOld & "2.vbk", #1/5/2026#)
+        Next
         File.WriteAllText(Path.Combine(msTargets, "ghost", "ghost-old1.vbk"), "old")
         File.WriteAllText(Path.Combine(msTargets, "ghost", "ghost-old2.vbk"), "old")
         Threading.Thread.Sleep(1100)
@@ -55,7 +61,7 @@ Public Class BackupTests
         Assert.IsTrue(File.Exists(Path.Combine(msTargets, "ghost", "ghost-old1.vbk")), "a failed backup prunes nothing")
 
         Dim oDb As DataRow = oLogs.Rows(0)
-        Assert.IsTrue(File.Exists(Path.Combine(msTargets, "mirror", oDb("FileName"))))
+        CollectionAssert.AreEquivalent({"db01-old2.vbk", oDb("FileName")}, Directory.GetFiles(sMirror).Select(Function(s) Path.GetFileName(s)))
         Assert.AreEqual(True, oDb("MirrorWorked"))
         Assert.AreEqual(msTargets & "/mirror\" & oDb("FileName"), oDb("MirrorTarget"))
         Assert.AreEqual(DBNull.Value, oWeb("MirrorWorked"))
