@@ -154,6 +154,23 @@ Public Class frmVmView
     End Sub
 
     ''' <summary>
+    ''' Context Menu option to add a new task; it needs no selected row.
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub AddANewTaskToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddANewTaskToolStripMenuItem.Click
+        Try
+            ' Task ID 0 makes the edit form start a new task.
+            If frmEditTask.LoadTheForm(0, frmScheduledVMs) = True Then
+                Call LoadTheList()
+            End If
+        Catch ex As Exception
+            ErrorReporting.WriteToErrorLog(msModuleName, "AddANewTaskToolStripMenuItem_Click", ex.Message, Erl)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' context Menu option to edit the selected task
     ''' </summary>
     ''' <param name="sender"></param>

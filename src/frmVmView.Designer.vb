@@ -41,6 +41,7 @@ Partial Class frmVmView
         Me.LastStarted = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.LastEnded = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.AddANewTaskToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditTheTaskToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditTheVMProperstiesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator()
@@ -160,9 +161,15 @@ Partial Class frmVmView
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditTheTaskToolStripMenuItem, Me.EditTheVMProperstiesToolStripMenuItem, Me.ToolStripMenuItem1, Me.BackupthisVMrightnowToolStripMenuItem, Me.BrowseTargetFolderToolStripMenuItem, Me.ToolStripMenuItem2, Me.FrefreshTheListToolStripMenuItem, Me.ToolStripMenuItem3, Me.CancelToolStripMenuItem})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddANewTaskToolStripMenuItem, Me.EditTheTaskToolStripMenuItem, Me.EditTheVMProperstiesToolStripMenuItem, Me.ToolStripMenuItem1, Me.BackupthisVMrightnowToolStripMenuItem, Me.BrowseTargetFolderToolStripMenuItem, Me.ToolStripMenuItem2, Me.FrefreshTheListToolStripMenuItem, Me.ToolStripMenuItem3, Me.CancelToolStripMenuItem})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
-        Me.ContextMenuStrip1.Size = New System.Drawing.Size(211, 154)
+        Me.ContextMenuStrip1.Size = New System.Drawing.Size(211, 176)
+        '
+        'AddANewTaskToolStripMenuItem
+        '
+        Me.AddANewTaskToolStripMenuItem.Name = "AddANewTaskToolStripMenuItem"
+        Me.AddANewTaskToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
+        Me.AddANewTaskToolStripMenuItem.Text = "Add a New Task"
         '
         'EditTheTaskToolStripMenuItem
         '
@@ -254,6 +261,7 @@ Partial Class frmVmView
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents TaskName As System.Windows.Forms.ColumnHeader
     Friend WithEvents lblSeconds As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents AddANewTaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditTheTaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditTheVMProperstiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator

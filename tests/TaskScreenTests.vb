@@ -112,7 +112,8 @@ Public Class TaskScreenTests
     End Sub
 
     <Test>
-    Public Sub TaskEditorAddsEditsAndDeletesTheTasksVms()
+    Public Sub VmViewAddsANewTaskWhoseEditorAddsEditsAndDeletesItsVms()
+        Dim f = VmView()
         Dim asSeen As New List(Of String)
         WhenShown(Of frmEditTask)(Sub(d)
                                       d.txtTaskName.Text = "New Task"
@@ -142,9 +143,10 @@ Public Class TaskScreenTests
                                       asSeen.Add(String.Join(",", Names(d.lstVmToBackup, 1)))
                                       d.cmdSave.PerformClick()
                                   End Sub)
-        Assert.IsTrue(Global.VeeamScheduler.My.MyProject.Forms.frmEditTask.LoadTheForm(0, MainForm()))
+        f.AddANewTaskToolStripMenuItem.PerformClick()
         Assert.AreEqual({"vm1,VM1|True", "VM1,vm2|False", "vm2"}, asSeen.ToArray())
         Assert.AreEqual(1, Query("SELECT tblVMs.ID FROM tblVMs JOIN tblTasks ON tblTasks.ID = tblVMs.tblTasks_ID WHERE TaskName = 'New Task' AND RunON = '_____F_'").Rows.Count)
+        Assert.AreEqual({"New Task|vm2"}, f.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text & "|" & i.SubItems(3).Text).ToArray())
     End Sub
 
     <Test>
