@@ -107,6 +107,7 @@ Partial Class frmSettings
         Me.GroupBox8.Controls.Add(Me.rbServiceInstallAsSystem)
         Me.GroupBox8.Controls.Add(Me.txtServiceName)
         Me.GroupBox8.Controls.Add(Me.Label5)
+        Me.GroupBox8.Enabled = False
         Me.GroupBox8.Location = New System.Drawing.Point(18, 19)
         Me.GroupBox8.Name = "GroupBox8"
         Me.GroupBox8.Size = New System.Drawing.Size(531, 229)

@@ -1,7 +1,7 @@
 ' Stand-in for the Windows service manager behind System.ServiceProcess.ServiceController, which
 ' Mono does not implement. Services live in a registry of folders, one per service, shared with
-' the InstallUtil.exe and sc.exe stand-ins: SERVICE_REGISTRY, else ~/.service-registry. A folder
-' holds "program" (the registered program), "account", "startmode" and, while it runs, "pid".
+' the InstallUtil.exe stand-in: SERVICE_REGISTRY, else ~/.service-registry. A folder holds
+' "program" (the registered program), "startmode" and, while it runs, "pid".
 Imports System.IO
 Imports System.Runtime.InteropServices
 
