@@ -1,12 +1,19 @@
 /* Stand-in for the two INI calls of Windows' kernel32 that modINI declares:
  * GetPrivateProfileStringW and WritePrivateProfileStringW. Built as libkernel32.so beside the
  * exe. Mono passes the strings as UTF-8 and copies the returned buffer back as UTF-8; paths come
- * with backslashes. Sections and keys match without case, as on Windows. */
+ * with backslashes. Sections and keys match without case, as on Windows. A reader holds a shared
+ * lock on the file and a writer an exclusive one from its read until it has renamed the changed
+ * copy over the file, so that no process sees another's half-written file and no write is lost,
+ * as on Windows. */
 #include <ctype.h>
+#include <fcntl.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+#include <sys/file.h>
+#include <sys/stat.h>
+#include <unistd.h>
 
 static char *unix_path(const char *path)
 {
@@ -17,12 +24,25 @@ static char *unix_path(const char *path)
     return p;
 }
 
-static char *read_file(const char *path)
+/* Opens the file and locks it: shared to read it, exclusive to change it. A writer that waited
+ * for a file that has been replaced since tries again on the new one. */
+static FILE *open_locked(const char *upath, int write)
 {
-    char *upath = unix_path(path), *text;
-    FILE *f = fopen(upath, "rb");
+    struct stat opened, named;
+    int fd;
+    while ((fd = open(upath, write ? O_RDONLY | O_CREAT : O_RDONLY, 0666)) >= 0) {
+        flock(fd, write ? LOCK_EX : LOCK_SH);
+        if (fstat(fd, &opened) == 0 && stat(upath, &named) == 0 && opened.st_ino == named.st_ino)
+            return fdopen(fd, "rb");
+        close(fd);
+    }
+    return NULL;
+}
+
+static char *read_file(FILE *f)
+{
+    char *text;
     long size = 0;
-    free(upath);
     if (f) {
         fseek(f, 0, SEEK_END);
         size = ftell(f);
@@ -32,7 +52,6 @@ static char *read_file(const char *path)
     if (f) {
         size = (long)fread(text, 1, size, f);
         text[size] = 0;
-        fclose(f);
     }
     return text;
 }
@@ -99,9 +118,14 @@ static int find_key(const char *text, const char *section, const char *key,
 int GetPrivateProfileStringW(const char *section, const char *key, const char *def,
                              char *buffer, int size, const char *path)
 {
-    char *text = read_file(path), *value = strdup(def ? def : "");
+    char *upath = unix_path(path), *text, *value = strdup(def ? def : "");
+    FILE *f = open_locked(upath, 0);
     const char *start, *end;
     int count = 0, i;
+    text = read_file(f);
+    if (f)
+        fclose(f);
+    free(upath);
     if (section && key && find_key(text, section, key, &start, &end) == 2) {
         char *line = strndup(start, (size_t)(end - start));
         free(value);
@@ -126,18 +150,24 @@ int GetPrivateProfileStringW(const char *section, const char *key, const char *d
 int WritePrivateProfileStringW(const char *section, const char *key, const char *value,
                                const char *path)
 {
-    char *text, *upath;
+    char *text, *upath, *tmp;
     const char *start, *end;
-    FILE *f;
-    int found;
+    FILE *locked, *f;
+    int found, ok;
     if (!section || !key || !value)
         return 0;
-    text = read_file(path);
-    found = find_key(text, section, key, &start, &end);
     upath = unix_path(path);
-    f = fopen(upath, "wb");
-    free(upath);
+    tmp = malloc(strlen(upath) + 5);
+    sprintf(tmp, "%s.tmp", upath);
+    locked = open_locked(upath, 1);
+    text = read_file(locked);
+    found = find_key(text, section, key, &start, &end);
+    f = locked ? fopen(tmp, "wb") : NULL;
     if (!f) {
+        if (locked)
+            fclose(locked);
+        free(tmp);
+        free(upath);
         free(text);
         return 0;
     }
@@ -149,7 +179,10 @@ int WritePrivateProfileStringW(const char *section, const char *key, const char 
     }
     fprintf(f, "%s=%s\r\n", key, value);
     fputs(end, f);
-    fclose(f);
+    ok = fclose(f) == 0 && rename(tmp, upath) == 0;
+    fclose(locked);
+    free(tmp);
+    free(upath);
     free(text);
-    return 1;
+    return ok;
 }
