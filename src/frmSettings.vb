@@ -69,14 +69,9 @@ Public Class frmSettings
             gsSmtpFromAddress = txtFromAddress.Text
             gsSmtpToAddresses = txtToAddresses.Text
 
-            Dim lSmtpPasswordEncrypted As String
-            Dim MyCrypt As Crypt_class
-            MyCrypt = New Crypt_class(sEncryptionKey)
-            MyCrypt = New Crypt_class(sEncryptionKey)
-            ' The SMTP password is held in gsSmtpPassword only in encrypted form, built with
-            ' sEncryptionKey.
-            lSmtpPasswordEncrypted = MyCrypt.EncryptData(txtSmtpPassword.Text)
-            gsSmtpPassword = lSmtpPasswordEncrypted
+            ' gsSmtpPassword holds the password as typed, as LoadProgramSettings leaves it;
+            ' SaveProgramSettings stores it encrypted with sEncryptionKey.
+            gsSmtpPassword = txtSmtpPassword.Text
             SaveProgramSettings()
             ' The form closes only after every value is copied and saved. On an exception the
             ' error is logged and the window stays open.

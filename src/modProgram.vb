@@ -183,7 +183,8 @@ Module modProgram
 
     ''' <summary>
     ''' Key names match the variable names and must stay identical to those read in
-    ''' LoadProgramSettings. Booleans are stored as True or False text.
+    ''' LoadProgramSettings. Booleans are stored as True or False text, and the SMTP password
+    ''' encrypted with sEncryptionKey.
     ''' </summary>
     Public Sub SaveProgramSettings()
         Try
@@ -201,7 +202,8 @@ Module modProgram
             Call WriteIni("Email", "gsSmtpUser", gsSmtpUser)
             Call WriteIni("Email", "gsSmtpFromAddress", gsSmtpFromAddress)
             Call WriteIni("Email", "gsSmtpToAddresses", gsSmtpToAddresses)
-            Call WriteIni("Email", "gsSmtpPassword", gsSmtpPassword)
+            Dim MyCrypt As New Crypt_class(sEncryptionKey)
+            Call WriteIni("Email", "gsSmtpPassword", MyCrypt.EncryptData(gsSmtpPassword))
         Catch ex As Exception
             Call WriteToErrorLog(msModuleName, "SaveProgramSettings", ex.Message, Erl)
         End Try

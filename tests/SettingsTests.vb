@@ -14,10 +14,15 @@ Public Class SettingsTests
         CloseAllForms()
     End Sub
 
-    Private Sub InSettings(oAction As Action(Of frmSettings))
+    ''' <summary>
+    ''' Opens Settings once for each action in one run of the program, then closes it.
+    ''' </summary>
+    Private Sub InSettings(ParamArray aoActions As Action(Of frmSettings)())
         Dim f = MainForm()
-        WhenShown(Of frmSettings)(oAction)
-        f.cmdSettings.PerformClick()
+        For Each oAction As Action(Of frmSettings) In aoActions
+            WhenShown(Of frmSettings)(oAction)
+            f.cmdSettings.PerformClick()
+        Next
         CloseAllForms()
     End Sub
 
@@ -39,7 +44,8 @@ Public Class SettingsTests
                        d.txtFromAddress.Text = "from@local"
                        d.txtToAddresses.Text = "to@local"
                        d.cmdSave.PerformClick()
-                   End Sub)
+                   End Sub,
+                   Sub(d) d.cmdSave.PerformClick())
         Dim sIni As String = File.ReadAllText(Path.Combine(ProgramFolder, "Settings.ini"))
         StringAssert.Contains("gsServiceName=OtherService", sIni)
         StringAssert.Contains("gbInstallServiceAsSystem=False", sIni)
@@ -58,6 +64,10 @@ Public Class SettingsTests
     Public Sub MakeVeeamZipPs1WritesTheScriptAndSavesItsPath()
         Dim sScript As String = WorkFolder & "\made.ps1"
         InSettings(Sub(d)
+                       d.txtSmtpPassword.Text = "p@ss word"
+                       d.cmdSave.PerformClick()
+                   End Sub)
+        InSettings(Sub(d)
                        ShowTabOf(d.cmdMakeVeeamZipPs1Script)
                        d.txtVeeamZipPs1.Text = sScript
                        AnswerBox("Cancel")
@@ -66,6 +76,7 @@ Public Class SettingsTests
                    End Sub)
         StringAssert.Contains("Start-VBRZip -Entity $vmentity", File.ReadAllText(Path.Combine(WorkFolder, "made.ps1")))
         StringAssert.Contains("gsVeeamZipPs1Path=" & sScript, File.ReadAllText(Path.Combine(ProgramFolder, "Settings.ini")))
+        StringAssert.DoesNotContain("p@ss word", File.ReadAllText(Path.Combine(ProgramFolder, "Settings.ini")), "the SMTP password stays encrypted")
     End Sub
 
     <Test>
