@@ -22,6 +22,8 @@ Public Class BackupVM_class
     Dim msActiveFileNameOnHD As String = ""
     Dim msVmNameReformated As String = ""
     Dim mbBackupWorked As Boolean = False
+    ' When this run started its batch file; a file made since then is this run's own
+    Dim mdBackupStarted As Date
 
     ' This is the ID that is dynamically assigned locally and is not persistent
     Dim mlLocalEntryID As Long = 0
@@ -132,6 +134,7 @@ Public Class BackupVM_class
                 UpdateMyServerEntry(mlSiteIDOnServer, msReturnedText, "In Progress", sMyMirror, LogIdOnServer)
                 If WriteTextToFile(sFileContent, msBatFileToRun, True) Then
                     ' Start the process now
+                    mdBackupStarted = Now
                     Dim t As New System.Threading.Thread(AddressOf RunMyBatFile)
                     t.Start()
                     Do While t.IsAlive
@@ -163,7 +166,7 @@ Public Class BackupVM_class
                     If mbBackupWorked Then
                         CleanUpOldFiles()
                     Else
-                        ' Backup did not work, delete partial files on NFS of most recent file, if they are newer than 24 hours
+                        ' Backup did not work, delete the partial file on NFS of most recent file, if this run made it
                         DeleteMyNewFileOnly(moVmObject.TargetFolder & "\" & msActiveFileNameOnHD)
                     End If
                     ' Done with execution of commands
@@ -252,10 +255,10 @@ Public Class BackupVM_class
         Try
             ' Make sure file exists first
             If File.Exists(MyFile) Then
-                ' Check to see if file is from today if so delete it from the target, as it was not good for the job to complete
+                ' Check to see if this run made the file, if so delete it from the target, as it was not good for the job to complete
                 Dim fi As System.IO.FileInfo
                 fi = New FileInfo(MyFile)
-                If DateDiff(DateInterval.Day, fi.CreationTime, Now()) <= 1 Then
+                If fi.CreationTime >= mdBackupStarted Then
                     File.Delete(MyFile)
                     ' Indicate that a file was successfully deleted
                     DeleteMyNewFileOnly = True
@@ -298,7 +301,7 @@ Public Class BackupVM_class
             MySize = 0
             If IO.Directory.Exists(moVmObject.TargetFolder) Then
                 diSource = New DirectoryInfo(moVmObject.TargetFolder)
-                For Each diFile In diSource.GetFiles(moVmObject.VMName & "*.vbk")
+                For Each diFile In diSource.GetFiles(msVmNameReformated & "*.vbk")
                     If diFile.CreationTime > MyDate Then
                         MyDate = diFile.CreationTime
                         MySize = diFile.Length

@@ -140,7 +140,7 @@ Public Class ScheduledTask
                 miActiveDaysToKeep = moTask.VMs(i).CopiesToKeep
 
                 ' '/', '%' and ':' become '_' so the name can be used in the batch file name and
-                ' in CleanUpOldFiles' search pattern.
+                ' in the search patterns of MyFileSize and CleanUpOldFiles.
                 msVmNameReformated = moTask.VMs(i).VMName.Replace("/", "_").Replace("%", "_").Replace(":", "_")
 
                 Dim bRunVm As Boolean = False
@@ -254,6 +254,9 @@ Public Class ScheduledTask
 
             MirrorMyVMs()
 
+            StatusText = ReturnStatusMessage(StatusMessages_e.Completed)
+            ExecuteBackupNow = True
+
         Catch ex As Exception
 
             WriteToErrorLog(msModuleName, "ExecuteBackupNow", ex.Message, Erl())
@@ -272,8 +275,8 @@ Public Class ScheduledTask
     End Function
 
     ''' <summary>
-    ''' The server shows "In Progress" while the copy runs. The local log always records the copy
-    ''' result and the target path.
+    ''' The server shows "In Progress" while the copy runs, then Successful or Failed. The local log
+    ''' always records the copy result and the target path.
     ''' </summary>
     Private Sub MirrorMyVMs()
 
@@ -295,6 +298,10 @@ Public Class ScheduledTask
                 If bMirrorWorked Then
 
                     sUploadToServerStatus = "Successful"
+
+                Else
+
+                    sUploadToServerStatus = "Failed"
 
                 End If
 
@@ -470,7 +477,7 @@ Public Class ScheduledTask
 
                 Dim oDirInfo As New DirectoryInfo(msActiveVmTarget)
 
-                Dim fiFileInfoArr As FileInfo() = oDirInfo.GetFiles(msActiveVmName & "*.vbk")
+                Dim fiFileInfoArr As FileInfo() = oDirInfo.GetFiles(msVmNameReformated & "*.vbk")
 
                 For Each fiFileInf As FileInfo In fiFileInfoArr
 

@@ -10,11 +10,12 @@ function Find-VBRViEntity {
 }
 
 # Writes <VM name><date>.vbk into -Folder and prints the session as a table whose last columns
-# are End Time and Result.
+# are End Time and Result. A file name can't hold what a Windows path can't, so those characters
+# of the VM name, and '%', become '_', the name the program looks for.
 function Start-VBRZip {
     param($Entity, [string]$Folder, [int]$Compression, [string]$AutoDelete, [switch]$DisableQuiesce)
     $started = Get-Date
-    $file = Join-Path $Folder ($Entity.Name + $started.ToString('yyyy-MM-ddTHHmmss') + '.vbk')
+    $file = Join-Path $Folder (($Entity.Name -replace '[\\/:*?"<>|%]', '_') + $started.ToString('yyyy-MM-ddTHHmmss') + '.vbk')
     Set-Content -Path $file -Value "Backup of $($Entity.Name), compression $Compression, auto delete $AutoDelete, quiesce disabled $DisableQuiesce"
     [pscustomobject]@{
         'Job Name'      = "$($Entity.Name) zip"

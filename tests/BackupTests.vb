@@ -43,7 +43,9 @@ Public Class BackupTests
             File.SetLastWriteTime(sOld & "2.vbk", #1/5/2026#)
         Next
         File.WriteAllText(Path.Combine(msTargets, "ghost", "ghost-old1.vbk"), "old")
-        File.WriteAllText(Path.Combine(msTargets, "ghost", "ghost-old2.vbk"), "old")
+        File.SetLastWriteTime(Path.Combine(msTargets, "ghost", "ghost-old1.vbk"), Today.AddDays(-2))
+        File.WriteAllText(Path.Combine(msTargets, "ghost", "ghost-old2.vbk"), "yesterday's good backup")
+        File.SetLastWriteTime(Path.Combine(msTargets, "ghost", "ghost-old2.vbk"), Today.AddDays(-1))
         Threading.Thread.Sleep(1100)
         WriteSettings("BackupAt=" & Format(DateAdd(DateInterval.Second, 3, Now), "HH:mm:ss"), "SiteName=Head Office", "gsWebServiceServer=" & WebService, "gsVeeamZipPs1Path=" & ProgramFolder & "\VeeamZip.ps1")
         Dim f = MainForm()
@@ -58,7 +60,7 @@ Public Class BackupTests
         StringAssert.EndsWith("Success", oWeb("BackupResult").ToString().Trim())
         CollectionAssert.AreEquivalent({"web01-old2.vbk", oWeb("FileName")}, Directory.GetFiles(sWeb).Select(Function(s) Path.GetFileName(s)))
         StringAssert.Contains("VM: ghost not found", oLogs.Rows(2)("BackupResult"))
-        Assert.IsTrue(File.Exists(Path.Combine(msTargets, "ghost", "ghost-old1.vbk")), "a failed backup prunes nothing")
+        CollectionAssert.AreEquivalent({"ghost-old1.vbk", "ghost-old2.vbk"}, Directory.GetFiles(Path.Combine(msTargets, "ghost")).Select(Function(s) Path.GetFileName(s)), "a failed backup deletes no earlier copy")
 
         Dim oDb As DataRow = oLogs.Rows(0)
         CollectionAssert.AreEquivalent({"db01-old2.vbk", oDb("FileName")}, Directory.GetFiles(sMirror).Select(Function(s) Path.GetFileName(s)))

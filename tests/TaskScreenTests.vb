@@ -10,7 +10,7 @@ Public Class TaskScreenTests
     Public Sub SetUp()
         ResetProgramData()
         msTargets = Path.Combine(WorkFolder, "tasks" & Now.Ticks)
-        Environment.SetEnvironmentVariable("BACKUP_SERVER_VMS", "vm1;vm2;vm3")
+        Environment.SetEnvironmentVariable("BACKUP_SERVER_VMS", "vm1;vm2;vm3;vm:2")
         WriteSettings("BackupAt=23:59:58", "gsWebServiceServer=" & WebService, "gsVeeamZipPs1Path=" & ProgramFolder & "\VeeamZip.ps1")
         modTasks.MakeVeeamZipPs1Script(ProgramFolder & "\VeeamZip.ps1")
     End Sub
@@ -153,7 +153,7 @@ Public Class TaskScreenTests
     Public Sub TaskEditorBacksUpTheSelectedVmAloneWithItsMirror()
         Dim lTask As Long = AddTask("Task A", True)
         AddVm("vm1", Path.Combine(msTargets, "vm1"), iTask:=lTask)
-        AddVm("vm2", Path.Combine(msTargets, "vm2"), sMirror:=Path.Combine(msTargets, "mirror"), iTask:=lTask)
+        AddVm("vm:2", Path.Combine(msTargets, "vm2"), sMirror:=Path.Combine(msTargets, "mirror"), iTask:=lTask)
         WhenShown(Of frmEditTask)(Sub(d)
                                       d.lstVmToBackup.Items(1).Selected = True
                                       d.BackupThisVMRightNowToolStripMenuItem.PerformClick()
@@ -163,11 +163,12 @@ Public Class TaskScreenTests
 
         Dim oLogs As DataTable = Query("SELECT tblLogs.*, VMName FROM tblLogs JOIN tblVMs ON tblVMs.ID = tblLogs.tblVMs_ID")
         Assert.AreEqual(1, oLogs.Rows.Count)
-        Assert.AreEqual({"vm2", True, True}, {oLogs.Rows(0)("VMName"), oLogs.Rows(0)("Success"), oLogs.Rows(0)("MirrorWorked")})
-        Assert.IsTrue(File.Exists(Path.Combine(msTargets, "mirror", oLogs.Rows(0)("FileName"))))
+        Assert.AreEqual({"vm:2", True, True}, {oLogs.Rows(0)("VMName"), oLogs.Rows(0)("Success"), oLogs.Rows(0)("MirrorWorked")})
+        StringAssert.StartsWith("vm_2", oLogs.Rows(0)("FileName"))
+        Assert.AreEqual(New FileInfo(Path.Combine(msTargets, "mirror", oLogs.Rows(0)("FileName"))).Length, oLogs.Rows(0)("SizeOfFile"))
         Assert.AreEqual(0, Directory.GetFiles(Path.Combine(msTargets, "vm1")).Length)
         Assert.AreEqual(1, Query("SELECT ID FROM tblTasks WHERE Status = 'Completed' AND DateTimeEnd >= DateTimeStart").Rows.Count)
-        Dim oEntry As DataRow = Query("SELECT tblEntries.* FROM tblEntries JOIN tblSites ON tblSites.ID = tblEntries.tblSites_id WHERE SiteName = 'Task A_vm2'", Path.Combine(WorkFolder, "report.db")).Rows(0)
+        Dim oEntry As DataRow = Query("SELECT tblEntries.* FROM tblEntries JOIN tblSites ON tblSites.ID = tblEntries.tblSites_id WHERE SiteName = 'Task A_vm:2'", Path.Combine(WorkFolder, "report.db")).Rows(0)
         Assert.AreEqual({"Successful", "Successful"}, {oEntry("BackupResult"), oEntry("MirrorResult")})
     End Sub
 
