@@ -18,7 +18,7 @@ Module modWebService
             Dim SQL As String = ""
             SQL &= "SELECT * "
             SQL &= "FROM " & TableName & " "
-            SQL &= "WHERE  " & TableName & "." & NameOfField & " = '" & Replace(ValueOfField, "'", "''") & "' "
+            SQL &= "WHERE  " & TableName & "." & NameOfField & " = '" & Replace(Replace(ValueOfField, "\", "\\"), "'", "''") & "' "
             dt = RESTRead(SQL)
             If dt.Rows.Count > 0 Then
                 For i = 0 To dt.Rows.Count - 1
@@ -26,6 +26,8 @@ Module modWebService
                 Next
             End If
         Catch ex As Exception
+            ' The server could not be asked: -1, so that no second row is inserted for a name it has
+            ID = -1
             Debug.Print(ex.Message)
         Finally
         End Try
@@ -85,14 +87,14 @@ Module modWebService
             If MySiteID > 0 Then
                 Dim values As New Collections.Specialized.NameValueCollection()
                 values.Add("tblSites_id", MySiteID)
-                values.Add("BackupLog", BackupLog.Replace("\", "\\"))
+                values.Add("BackupLog", BackupLog)
                 values.Add("LastUpdated", Format(Now(), "yyyy-MM-dd HH:mm:ss"))
                 values.Add("BackupResult", BackupResult)
                 values.Add("MirrorResult", MirrorResult)
                 values.Add("BackupType", "FULL")
                 values.Add("BackupSet", CStr(0))
                 values.Add("ExpiresOn", "")
-                values.Add("DateModified", Format(Now(), "yyyy/MM/dd HH:mm:ss"))
+                values.Add("DateModified", Format(Now(), "yyyy\/MM\/dd HH:mm:ss"))
                 lNewID = MakeZeroIfNull(RESTInsert("tblentries", values), "")
             End If
         Catch ex As Exception
@@ -107,14 +109,14 @@ Module modWebService
             If MySiteID > 0 Then
                 Dim values As New Collections.Specialized.NameValueCollection()
                 values.Add("tblSites_id", MySiteID)
-                values.Add("BackupLog", BackupLog.Replace("\", "\\"))
+                values.Add("BackupLog", BackupLog)
                 values.Add("LastUpdated", Format(Now(), "yyyy-MM-dd HH:mm:ss"))
                 values.Add("BackupResult", BackupResult)
                 values.Add("MirrorResult", MirrorResult)
                 values.Add("BackupType", "FULL")
                 values.Add("BackupSet", CStr(0))
                 values.Add("ExpiresOn", "")
-                values.Add("DateModified", Format(Now(), "yyyy/MM/dd HH:mm:ss"))
+                values.Add("DateModified", Format(Now(), "yyyy\/MM\/dd HH:mm:ss"))
                 If MakeZeroIfNull(RESTUpdate("tblentries", IdOnServer, values), "") = 1 Then
                     iResult = True
                 End If
@@ -154,6 +156,7 @@ Module modWebService
                 Else
                     iCheck = iCheck - 1
                     If iCheck <= 0 Then
+                        iCheck = 5
                         Exit Function
                     End If
                     iResult = RESTCheck()
@@ -162,6 +165,7 @@ Module modWebService
         Catch ex As Exception
             iCheck = iCheck - 1
             If iCheck <= 0 Then
+                iCheck = 5
                 Exit Function
             End If
             iResult = RESTCheck()
@@ -191,6 +195,7 @@ Module modWebService
             End Using
         Catch ex As Exception
             WriteToErrorLog("modREST", "RESTRead", ex.Message, 0)
+            Throw
         End Try
         Return dt
     End Function
@@ -205,7 +210,7 @@ Module modWebService
                 Dim sValues As String = ""
                 For Each key In NamesAndValues.Keys
                     sColumns &= key & ", "
-                    sValues &= "'" & NamesAndValues.Item(key).ToString.Replace("'", "''") & "', "
+                    sValues &= "'" & NamesAndValues.Item(key).ToString.Replace("\", "\\").Replace("'", "''") & "', "
                 Next
                 sColumns = sColumns.Substring(0, Len(sColumns) - 2)
                 sValues = sValues.Substring(0, Len(sValues) - 2)
@@ -237,7 +242,7 @@ Module modWebService
                 Dim sSQL As String = ""
                 Dim sColumns As String = ""
                 For Each key In NamesAndValues.Keys
-                    sColumns &= key & " = " & "'" & NamesAndValues.Item(key).ToString.Replace("'", "''") & "', "
+                    sColumns &= key & " = " & "'" & NamesAndValues.Item(key).ToString.Replace("\", "\\").Replace("'", "''") & "', "
                 Next
                 sColumns = sColumns.Substring(0, Len(sColumns) - 2)
                 sSQL &= ""

@@ -4,7 +4,8 @@
     python3 webserver.py PORT DATABASE FOLDER
 
 Listens on 127.0.0.1:PORT. POST read.php, insert.php and update.php run the SQL in the form
-field sSelect on its own SQLite database DATABASE (tables tblSites and tblEntries) and answer as
+field sSelect on its own SQLite database DATABASE (tables tblSites and tblEntries), reading a
+backslash in a quoted string as an escape as the server's database does, and answer as
 the program reads it: read.php with the column names and then one record per row, fields joined
 by ^%^% and records by ^^%^; insert.php with the new row's ID; update.php with the number of rows
 changed. A GET answers with the file of FOLDER named by the address's last part, also when the
@@ -12,6 +13,7 @@ server is used as an HTTP proxy (http_proxy=http://127.0.0.1:PORT), so that a fi
 address reaches it.
 """
 import os
+import re
 import sqlite3
 import sys
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
@@ -24,6 +26,17 @@ CREATE TABLE IF NOT EXISTS tblEntries (ID INTEGER PRIMARY KEY AUTOINCREMENT, tbl
     BackupLog TEXT, LastUpdated TEXT, BackupResult TEXT, MirrorResult TEXT, BackupType TEXT,
     BackupSet TEXT, ExpiresOn TEXT, DateModified TEXT);
 """
+ESCAPES = {"0": "\0", "b": "\b", "n": "\n", "r": "\r", "t": "\t", "Z": "\x1a"}
+
+
+def sqlite_sql(sql):
+    """Reads each quoted string of the statement with its backslash escapes and quotes it again
+    for SQLite, which has none."""
+    def literal(m):
+        text = re.sub(r"\\(.)|''", lambda e: "'" if e.group(1) is None else ESCAPES.get(e.group(1), e.group(1)),
+                      m.group(1), flags=re.S)
+        return "'" + text.replace("'", "''") + "'"
+    return re.sub(r"'((?:[^'\\]|\\.|'')*)'", literal, sql, flags=re.S)
 
 
 class Handler(BaseHTTPRequestHandler):
@@ -40,7 +53,7 @@ class Handler(BaseHTTPRequestHandler):
         form = parse_qs(self.rfile.read(int(self.headers.get("Content-Length", 0))).decode("utf-8"))
         sql = form.get("sSelect", [""])[0]
         with sqlite3.connect(DATABASE) as db:
-            cursor = db.execute(sql)
+            cursor = db.execute(sqlite_sql(sql))
             if page == "read.php":
                 records = ["^%^%".join(c[0] for c in cursor.description)]
                 records += ["^%^%".join("" if v is None else str(v) for v in row) for row in cursor]

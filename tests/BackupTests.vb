@@ -116,7 +116,8 @@ Public Class BackupTests
         f.ListView1.Items(0).Selected = True
         f.BackupThisVMRightNowToolStripMenuItem.PerformClick()
         Assert.AreEqual(True, Logs().Rows(0)("Success"))
-        StringAssert.Contains("Routine: RESTInsert", ErrorLog())
+        StringAssert.Contains("Routine: RESTRead", ErrorLog())
+        StringAssert.DoesNotContain("Routine: RESTInsert", ErrorLog(), "no site row is added for a name the server could not be asked about")
     End Sub
 
     <Test>
