@@ -15,26 +15,26 @@ Module modPowershell
     Public Function RunPowersellScript(VMName As String, TargetFolder As String, Optional CompressionLevel As Integer = 5, Optional AutoDelete As String = "Never") As String
 
         Dim sResults As String = ""
+        Dim oRunSpace As Runspace = Nothing
 
         Try
-            Dim oRunSpace As Runspace = RunspaceFactory.CreateRunspace()
+            oRunSpace = RunspaceFactory.CreateRunspace()
 
             ' open it
             oRunSpace.Open()
 
-            If File.Exists(gsPathOfVeeamZipPS1) = False Then
+            If File.Exists(gsVeeamZipPs1Path) = False Then
                 Call MakeVeeamZipPs1Script(gsVeeamZipPs1Path)
             End If
 
-            ' create a pipeline and feed it the script
+            ' create a pipeline and feed it the script with its parameters
             Dim veeamPipeline As Pipeline = oRunSpace.CreatePipeline()
-            veeamPipeline.Commands.AddScript(gsPathOfVeeamZipPS1)
 
-            Dim VeeamCommand As New Command("Get-Process")
-            VeeamCommand.Parameters.Add("$VM", VMName)
-            VeeamCommand.Parameters.Add("$Destination", TargetFolder)
-            VeeamCommand.Parameters.Add("$Compression", CompressionLevel)
-            VeeamCommand.Parameters.Add("$AutoDelete", AutoDelete)
+            Dim VeeamCommand As New Command(gsVeeamZipPs1Path)
+            VeeamCommand.Parameters.Add("VM", VMName)
+            VeeamCommand.Parameters.Add("Destination", TargetFolder)
+            VeeamCommand.Parameters.Add("Compression", CompressionLevel)
+            VeeamCommand.Parameters.Add("AutoDelete", AutoDelete)
             veeamPipeline.Commands.Add(VeeamCommand)
 
             ' execute the script
@@ -57,6 +57,8 @@ Module modPowershell
             ' Any failure is logged and an empty string is returned, so callers cannot tell a
             ' failure from a run that produced no output.
             Call WriteToErrorLog(msModuleName, "RunPowersellScript", ex.Message, Erl)
+        Finally
+            If oRunSpace IsNot Nothing Then oRunSpace.Dispose()
         End Try
 
         RunPowersellScript = sResults
