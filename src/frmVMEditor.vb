@@ -22,6 +22,8 @@ Public Class frmVMEditor
             'the mirror folder is required only if Mirroring is Set to Yes
             If rbMirrorYes.Checked Then
                 If txtMirror.Text.Trim = "" Then iErrorCount += 1 : txtMirror.BackColor = Color.LightPink Else txtMirror.BackColor = SystemColors.Window
+            Else
+                txtMirror.BackColor = SystemColors.Window
             End If
             bReturn = If(iErrorCount > 0, False, True)
         Catch ex As Exception
@@ -106,8 +108,8 @@ Public Class frmVMEditor
                     txtMirror.Text = myReader("MirrorTarget").ToString
                 End While
                 myReader = Nothing
+                bReturn = True
             End If
-            bReturn = True
         Catch ex As Exception
             ErrorReporting.WriteToErrorLog(msModuleName, "LoadTheFromDB", ex.Message, Erl())
         Finally

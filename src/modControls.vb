@@ -115,9 +115,9 @@ Module modControls
                     newitem = MyList.Items.Add(MyDT.Rows(i)(0).ToString)
                     For j As Int32 = 1 To MyDT.Columns.Count - 1
                         newitem.SubItems.Add(MyDT.Rows(i)(j).ToString)
-                        DataTableToListView = True
                     Next
                 Next
+                DataTableToListView = True
             End If
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "DataTableToListView", ex.Message, Erl)
