@@ -11,6 +11,7 @@ Module ErrorReporting
     ''' <returns>true or false</returns>
     Public Function WriteToErrorLog(ByVal sModulemName As String, ByVal sRoutine As String, ByVal sText As String, Optional ByVal ERL As Long = 0) As Boolean
         WriteToErrorLog = False
+        Dim objWriter As IO.StreamWriter = Nothing
         Try
             Dim sErrorText As String = ""
             sErrorText &= "Date/Time: " & Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf
@@ -22,7 +23,6 @@ Module ErrorReporting
             Debug.Print(sErrorText)
 
             Dim objFile As IO.FileInfo = New IO.FileInfo(gsErrorLogFile)
-            Dim objWriter As IO.StreamWriter = Nothing
             If objFile.Exists Then
                 objWriter = IO.File.AppendText(gsErrorLogFile)
             Else
@@ -36,6 +36,8 @@ Module ErrorReporting
             WriteToErrorLog = True
         Catch ex As Exception
             WriteToErrorLog = False
+        Finally
+            If objWriter IsNot Nothing Then objWriter.Dispose()
         End Try
     End Function
 End Module

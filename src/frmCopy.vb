@@ -86,12 +86,14 @@ Public Class frmCopy
     End Sub
 
     Private Sub DoTheCopy()
+        Dim inStream As System.IO.FileStream = Nothing
+        Dim outStream As System.IO.FileStream = Nothing
         Try
             Try
 
 
-                Dim inStream As System.IO.FileStream = System.IO.File.OpenRead(msSource)
-                Dim outStream As New System.IO.FileStream(msTarget, System.IO.FileMode.Create)
+                inStream = System.IO.File.OpenRead(msSource)
+                outStream = New System.IO.FileStream(msTarget, System.IO.FileMode.Create)
                 Dim lSourceSize As Long
                 lSourceSize = inStream.Length
                 mlFileSize = lSourceSize
@@ -132,7 +134,10 @@ Public Class frmCopy
                 ErrorReporting.WriteToErrorLog(msModuleName, "DoTheCopy", ex.Message, Erl)
             End Try
         Finally
-            ' Set even after an exception, otherwise the form could never close.
+            ' The streams are closed and the flag set even after an exception, otherwise the files
+            ' stay locked and the form could never close.
+            If inStream IsNot Nothing Then inStream.Close()
+            If outStream IsNot Nothing Then outStream.Close()
             mbOkToClose = True
         End Try
     End Sub

@@ -598,6 +598,7 @@ Public Class frmScheduledVMs
         Catch ex As Exception
             ErrorReporting.WriteToErrorLog(msModuleName, "cmdUpdate_Click", ex.Message, Erl)
         Finally
+            If webClient IsNot Nothing Then webClient.Dispose()
             Me.Cursor = Cursors.Default
         End Try
 

@@ -136,6 +136,7 @@ Public Class frmSettings
                 Else
                     lblServiceStatus.Text = "NOT Running"
                 End If
+                ctrlService.Dispose()
                 gbServiceInstalled = True
             End If
         Catch ex As Exception

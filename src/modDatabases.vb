@@ -697,6 +697,7 @@ Module modDatabases
                     MyDataTable.Rows.Add(MyRow)
 
                 Loop
+                reader.Close()
                 reader = Nothing
                 GetVmListToBackup = True
             End If

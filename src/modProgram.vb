@@ -35,6 +35,7 @@ Module modProgram
     ''' </summary>
     Public Function WriteToProgramLog(sText As String) As Boolean
         Dim bResults As Boolean = False
+        Dim oFileStream As IO.StreamWriter = Nothing
 
         Try
             Dim sLog As String = ""
@@ -44,7 +45,6 @@ Module modProgram
 
             ' Create a file to write to.
             Dim oFile As New IO.FileInfo(gsProgramLog)
-            Dim oFileStream As IO.StreamWriter
             If oFile.Exists Then
                 ' Open the file to write to.
                 oFileStream = IO.File.AppendText(gsProgramLog)
@@ -59,6 +59,8 @@ Module modProgram
             bResults = True
         Catch ex As Exception
             bResults = False 'By trapping and ignoring errors here, we can be called recurively
+        Finally
+            If oFileStream IsNot Nothing Then oFileStream.Dispose()
         End Try
 
         Return bResults
@@ -169,6 +171,7 @@ Module modProgram
                         b = True
                     End If
                 Loop
+                rdr.Close()
                 rdr = Nothing
             End If
         Catch ex As Exception

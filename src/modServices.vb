@@ -25,7 +25,7 @@ Module modServices
     Public Function ServiceControl(ByVal ServiceName As String, ByVal MyFunction As ServiceFunction_enum, ByVal CallingForm As Form, Optional ByVal sMachineName As String = "", Optional ByVal sUserName As String = "", Optional ByVal sPassword As String = "") As Boolean
         'Stops and StartS the Service
         Dim bOK As Boolean = False
-        Dim s As System.ServiceProcess.ServiceController
+        Dim s As System.ServiceProcess.ServiceController = Nothing
         Try
             CallingForm.Cursor = Cursors.WaitCursor
             ' InstallUtil.exe and the service executable are expected in this program's own
@@ -82,6 +82,7 @@ Module modServices
             ErrorReporting.WriteToErrorLog(msModuleName, "ServiceControl", exError.Message, Erl())
         Finally
             CallingForm.Cursor = Cursors.Default
+            If s IsNot Nothing Then s.Dispose()
         End Try
         Return bOK
     End Function
@@ -138,7 +139,7 @@ Module modServices
         Catch ex As Exception
             ErrorReporting.WriteToErrorLog(msModuleName, "ServiceIsRunning", ex.Message, Erl())
         Finally
-            s.Dispose()
+            If s IsNot Nothing Then s.Dispose()
             s = Nothing
         End Try
         Return bOK
@@ -173,9 +174,12 @@ Module modServices
                 MyProI.WindowStyle = ProcessWindowStyle.Normal
                 If WorkingDirectory <> "" Then MyProI.WorkingDirectory = WorkingDirectory
                 Dim MyProp As Process = Process.Start(MyProI)
-                ' Setting the priority throws if the process has already exited, and the Catch
-                ' then returns Nothing.
-                MyProp.PriorityClass = ProcessPriorityClass.BelowNormal
+                ' Setting the priority throws if the process has already exited; its exit code is
+                ' still read.
+                Try
+                    MyProp.PriorityClass = ProcessPriorityClass.BelowNormal
+                Catch ex As Exception
+                End Try
                 If bWait Then
                     If iTimeOut = 0 Then
                         MyProp.WaitForExit()
@@ -184,6 +188,7 @@ Module modServices
                     End If
                     oResult = MyProp.ExitCode.ToString
                 End If
+                MyProp.Dispose()
             End If
         Catch ex As Exception
             Debug.Print(ex.Message)

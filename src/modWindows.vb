@@ -115,6 +115,7 @@ Module modWindows
 
             Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessById(ID)
             proc.Kill()
+            proc.Dispose()
             KillProcessByID = True
         Catch ex As Exception
             Call ErrorReporting.WriteToErrorLog(msModuleName, "KillProcessByID", ex.Message, Erl())
@@ -139,10 +140,15 @@ Module modWindows
             startInfo.RedirectStandardError = False
             startInfo.WindowStyle = ProcessWindowStyle.Normal
             p = System.Diagnostics.Process.Start(startInfo)
-            p.PriorityClass = ProcessPriorityClass.BelowNormal
+            ' Setting the priority throws if the process has already exited; its output is still read.
+            Try
+                p.PriorityClass = ProcessPriorityClass.BelowNormal
+            Catch ex As Exception
+            End Try
             ' Write out the output
             sTextReturned = p.StandardOutput.ReadToEnd()
             p.WaitForExit(TimeOutInSeconds) ' Wait until exe is closed
+            p.Dispose()
             p = Nothing
             ' True means the process started and its output was read. The exit code is not
             ' checked.

@@ -149,6 +149,10 @@ Namespace Global.System.Data.OleDb
             Return False
         End Function
 
+        Public Sub Close()
+            moReader.Close()
+        End Sub
+
         ''' <summary>
         ''' Date columns read back as dates from any date text the program stored in them, as with
         ''' Access.
