@@ -63,7 +63,7 @@ Public Class Mirror_class
                 WriteToProgramLog("Starting Mirror")
                 WriteToProgramLog("Sending Mirror Starting on Server at ID: " & siteIdOnServer & ", Local ID: " & lVmIdLocal)
                 ' Update web server indicating in progress
-                UpdateMirroResultOnServer(sResult, siteIdOnServer)
+                UpdateMirrorResultOnServer(sResult, siteIdOnServer)
                 MySource = dr("SourceFolder") & "\" & dr("FileName")
                 MyTarget = dr("TargetFolder") & "\" & dr("FileName")
                 ' First delete old files from Mirror
@@ -85,7 +85,7 @@ Public Class Mirror_class
                 ' Update the status on the web server
 
 
-                UpdateMirroResultOnServer(sResult, siteIdOnServer)
+                UpdateMirrorResultOnServer(sResult, siteIdOnServer)
 
 
             Next

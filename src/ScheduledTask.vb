@@ -126,7 +126,7 @@ Public Class ScheduledTask
             Dim sBatching As String
             Dim sActiveServerName As String
             Dim lActiveServerSiteID As Long
-            Dim sActiveFileLenght As Long
+            Dim lActiveFileLength As Long
 
             SetValueToField("tblTasks", moTask.ID, "Status", ReturnStatusMessage(StatusMessages_e.Running))
             SetValueToField("tblTasks", moTask.ID, "DateTimeStart", Format(Now(), "yyyy-MM-dd HH:mm:ss"))
@@ -209,7 +209,7 @@ Public Class ScheduledTask
                             My.Application.DoEvents()
                         End While
 
-                        sActiveFileLenght = MyFileSize()
+                        lActiveFileLength = MyFileSize()
 
                         mbBackupWorked = BackupWorked()
 
@@ -219,7 +219,7 @@ Public Class ScheduledTask
                             sStatusForWebserver = "Successful"
                         End If
 
-                        UpdateLogEntryToDB(lLogID, lActiveVmID, sActiveFileLenght, msActiveFileNameOnHD, msReturnedText, mbBackupWorked, lServerLogEntryID)
+                        UpdateLogEntryToDB(lLogID, lActiveVmID, lActiveFileLength, msActiveFileNameOnHD, msReturnedText, mbBackupWorked, lServerLogEntryID)
 
                         UpdateMyServerEntry(lActiveServerSiteID, msReturnedText, sStatusForWebserver, "Will Follow", lServerLogEntryID)
 
@@ -230,13 +230,13 @@ Public Class ScheduledTask
                         ' Mirror copies are queued here and done in MirrorMyVMs after every VM has
                         ' run, so copying never delays the next backup.
                         If moTask.VMs(i).DoMirror And mbBackupWorked Then
-                            Dim drNewMirrerRow As DataRow
-                            drNewMirrerRow = dtMirror.NewRow()
-                            drNewMirrerRow("tblLogID") = lLogID
-                            drNewMirrerRow("EntryIdOnServer") = lServerLogEntryID
-                            drNewMirrerRow("SourceFilePath") = moTask.VMs(i).TargetFolder & "\" & msActiveFileNameOnHD
-                            drNewMirrerRow("TargetFilePath") = moTask.VMs(i).MirrorTarget & "\" & msActiveFileNameOnHD
-                            dtMirror.Rows.Add(drNewMirrerRow)
+                            Dim drNewMirrorRow As DataRow
+                            drNewMirrorRow = dtMirror.NewRow()
+                            drNewMirrorRow("tblLogID") = lLogID
+                            drNewMirrorRow("EntryIdOnServer") = lServerLogEntryID
+                            drNewMirrorRow("SourceFilePath") = moTask.VMs(i).TargetFolder & "\" & msActiveFileNameOnHD
+                            drNewMirrorRow("TargetFilePath") = moTask.VMs(i).MirrorTarget & "\" & msActiveFileNameOnHD
+                            dtMirror.Rows.Add(drNewMirrorRow)
                         End If
 
                         WriteToProgramLog("Deleting old files, keeping " & miActiveDaysToKeep)
@@ -288,7 +288,7 @@ Public Class ScheduledTask
                 Dim lTblLogID As Long = dr("tblLogID")
                 Dim lServerLogID As Object = dr("EntryIdOnServer")
 
-                UpdateMirroResultOnServer(sUploadToServerStatus, lServerLogID)
+                UpdateMirrorResultOnServer(sUploadToServerStatus, lServerLogID)
 
                 bMirrorWorked = CopyMyFile(dr("SourceFilePath"), dr("TargetFilePath"))
 
@@ -305,7 +305,7 @@ Public Class ScheduledTask
 
                 End If
 
-                UpdateMirroResultOnServer(sUploadToServerStatus, lServerLogID)
+                UpdateMirrorResultOnServer(sUploadToServerStatus, lServerLogID)
 
             Next
         Catch ex As Exception

@@ -35,7 +35,7 @@ Partial Class frmEditTask
         Me.cmdNone = New System.Windows.Forms.Button
         Me.cmdAllDays = New System.Windows.Forms.Button
         Me.cboRunEveryWeek = New System.Windows.Forms.ComboBox
-        Me.dpStaringOn = New System.Windows.Forms.DateTimePicker
+        Me.dpStartingOn = New System.Windows.Forms.DateTimePicker
         Me.dpRunAt = New System.Windows.Forms.DateTimePicker
         Me.chkSaturday = New System.Windows.Forms.CheckBox
         Me.chkSunday = New System.Windows.Forms.CheckBox
@@ -158,7 +158,7 @@ Partial Class frmEditTask
         Me.GroupBoxTask.Controls.Add(Me.lblRunON)
         Me.GroupBoxTask.Controls.Add(Me.Label7)
         Me.GroupBoxTask.Controls.Add(Me.Label6)
-        Me.GroupBoxTask.Controls.Add(Me.dpStaringOn)
+        Me.GroupBoxTask.Controls.Add(Me.dpStartingOn)
         Me.GroupBoxTask.Controls.Add(Me.dpRunAt)
         Me.GroupBoxTask.Controls.Add(Me.chkSaturday)
         Me.GroupBoxTask.Controls.Add(Me.chkSunday)
@@ -202,14 +202,14 @@ Partial Class frmEditTask
         Me.cboRunEveryWeek.Size = New System.Drawing.Size(47, 21)
         Me.cboRunEveryWeek.TabIndex = 16
         '
-        'dpStaringOn
+        'dpStartingOn
         '
-        Me.dpStaringOn.CustomFormat = "yyyy-MM-dd, ddd"
-        Me.dpStaringOn.Format = System.Windows.Forms.DateTimePickerFormat.Custom
-        Me.dpStaringOn.Location = New System.Drawing.Point(107, 143)
-        Me.dpStaringOn.Name = "dpStaringOn"
-        Me.dpStaringOn.Size = New System.Drawing.Size(113, 20)
-        Me.dpStaringOn.TabIndex = 19
+        Me.dpStartingOn.CustomFormat = "yyyy-MM-dd, ddd"
+        Me.dpStartingOn.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dpStartingOn.Location = New System.Drawing.Point(107, 143)
+        Me.dpStartingOn.Name = "dpStartingOn"
+        Me.dpStartingOn.Size = New System.Drawing.Size(113, 20)
+        Me.dpStartingOn.TabIndex = 19
         '
         'dpRunAt
         '
@@ -591,7 +591,7 @@ Partial Class frmEditTask
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents GroupBoxTask As System.Windows.Forms.GroupBox
     Friend WithEvents cboRunEveryWeek As System.Windows.Forms.ComboBox
-    Friend WithEvents dpStaringOn As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dpStartingOn As System.Windows.Forms.DateTimePicker
     Friend WithEvents dpRunAt As System.Windows.Forms.DateTimePicker
     Friend WithEvents chkSaturday As System.Windows.Forms.CheckBox
     Friend WithEvents chkSunday As System.Windows.Forms.CheckBox

@@ -52,7 +52,7 @@ Public Class frmEditTask
                     TextToCheck(myReader.Item("RunON"))
                     cboRunEveryWeek.Text = myReader.Item("RunEvery").ToString
                     dpRunAt.Text = myReader.Item("RunAt").ToString
-                    dpStaringOn.Value = CDate(myReader.Item("StartingOn"))
+                    dpStartingOn.Value = CDate(myReader.Item("StartingOn"))
                     lblNextRun.Text = myReader.Item("NextRunDate").ToString
                     lblLastRun.Text = myReader.Item("LastRunDate").ToString
                 Loop
@@ -79,7 +79,7 @@ Public Class frmEditTask
             txtTaskName.Text = ""
             cboRunEveryWeek.Text = 1
             dpRunAt.Text = Format(Now, "HH:mm")
-            dpStaringOn.Value = Now
+            dpStartingOn.Value = Now
             ' Placeholder dates; SaveTheForm substitutes the same value when a label is blank.
             lblNextRun.Text = "1970-01-01 00:00:00"
             lblLastRun.Text = "1970-01-01 00:00:00"
@@ -95,7 +95,7 @@ Public Class frmEditTask
             txtTaskName.BackColor = System.Drawing.SystemColors.Control
             cboRunEveryWeek.BackColor = System.Drawing.SystemColors.Window
             dpRunAt.BackColor = System.Drawing.SystemColors.Control
-            dpStaringOn.BackColor = System.Drawing.SystemColors.Control
+            dpStartingOn.BackColor = System.Drawing.SystemColors.Control
             lblNextRun.BackColor = System.Drawing.SystemColors.Control
             lstVmToBackup.BackColor = System.Drawing.SystemColors.Window
             chkSunday.BackColor = System.Drawing.SystemColors.ButtonFace
@@ -226,7 +226,7 @@ Public Class frmEditTask
                     .Parameters.AddWithValue("LastRunDate", IIf(lblLastRun.Text.Trim = "", "1970-01-01 00:00:00", lblLastRun.Text))
                     ' Taken from Value and not Text, so the stored format does not depend on the
                     ' picker's display format "yyyy-MM-dd, ddd".
-                    .Parameters.AddWithValue("StartingOn", Format(dpStaringOn.Value, "yyyy-MM-dd HH:mm:ss"))
+                    .Parameters.AddWithValue("StartingOn", Format(dpStartingOn.Value, "yyyy-MM-dd HH:mm:ss"))
                 End With
                 cmdDB.ExecuteNonQuery()
                 ' lblID takes the value GetIdFromCommand returns; once it is nonzero, later saves
@@ -258,7 +258,7 @@ Public Class frmEditTask
             Else
                 ' This is formatted without seconds, while ResetForm and SaveTheForm use
                 ' "yyyy-MM-dd HH:mm:ss", so lblNextRun holds either form.
-                NextRunDateAndTime = Format(NextScheduledTime(dpStaringOn.Value, dpRunAt.Value, iCount, sDaysArr), "yyyy-MM-dd HH:mm")
+                NextRunDateAndTime = Format(NextScheduledTime(dpStartingOn.Value, dpRunAt.Value, iCount, sDaysArr), "yyyy-MM-dd HH:mm")
             End If
             ' Writing the label before ValidateControls matters, because validation reads
             ' lblNextRun to decide whether the schedule is valid.
@@ -424,7 +424,7 @@ Public Class frmEditTask
         NextRunDateAndTime()
     End Sub
 
-    Private Sub dpStaringOn_ValueChanged(sender As Object, e As System.EventArgs) Handles dpStaringOn.ValueChanged
+    Private Sub dpStartingOn_ValueChanged(sender As Object, e As System.EventArgs) Handles dpStartingOn.ValueChanged
         NextRunDateAndTime()
     End Sub
 
@@ -519,11 +519,11 @@ Public Class frmEditTask
     Private Sub BackupThisVMRightNowToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles BackupThisVMRightNowToolStripMenuItem.Click
         Try
             If lstVmToBackup.SelectedItems.Count > 0 Then
-                Dim iTask As Long = MakeZeroIfNull(lblID.Text, "")
+                Dim lTaskID As Long = MakeZeroIfNull(lblID.Text, "")
                 ' Only the first selected VM is backed up, even when several rows are selected.
-                Dim iVmIDID As Long = MakeZeroIfNull(lstVmToBackup.SelectedItems(0).SubItems(0).Text, "")
-                Dim obj As New ScheduledTask(iTask)
-                obj.ExecuteBackupNow("", iVmIDID)
+                Dim lVmID As Long = MakeZeroIfNull(lstVmToBackup.SelectedItems(0).SubItems(0).Text, "")
+                Dim obj As New ScheduledTask(lTaskID)
+                obj.ExecuteBackupNow("", lVmID)
                 WriteTextToFile(obj.ReturnedText, gsLogFile, False)
                 obj = Nothing
             End If

@@ -90,7 +90,7 @@ Public Class frmEditVM
             ' in cmdSave_Click sets it True.
             mbOK = False
 
-            If LoadTheFromDB(ID) Then
+            If LoadFormFromDB(ID) Then
                 Me.ShowDialog(CallingForm)
             End If
 
@@ -129,7 +129,7 @@ Public Class frmEditVM
     End Sub
 #End Region
 #Region " Load From DB"
-    Private Function LoadTheFromDB(ByVal ID As Long) As Boolean
+    Private Function LoadFormFromDB(ByVal ID As Long) As Boolean
         Dim bState As Boolean = False
         Dim oDBConn As New OleDb.OleDbConnection
         Dim oCommand As New OleDb.OleDbCommand
@@ -168,7 +168,7 @@ Public Class frmEditVM
             ' the defaults.
             bState = True
         Catch ex As Exception
-            ErrorReporting.WriteToErrorLog(msModuleName, "LoadTheFromDB", ex.Message, Erl())
+            ErrorReporting.WriteToErrorLog(msModuleName, "LoadFormFromDB", ex.Message, Erl())
 
         Finally
             oCommand.Dispose()

@@ -45,7 +45,7 @@ Public Class frmVMEditor
             lblOrderNumber.Text = CStr(OrderNumber)
             mbOK = False
             'Load other form data if needed
-            If LoadTheFromDB(CLng(ID)) Then ShowDialog(CallingForm)
+            If LoadFormFromDB(CLng(ID)) Then ShowDialog(CallingForm)
             'Return TRUE only if the user saved
             If mbOK = True Then bReturn = True
         Catch ex As Exception
@@ -75,7 +75,7 @@ Public Class frmVMEditor
             ErrorReporting.WriteToErrorLog(msModuleName, "ResetForm", ex.Message, Erl())
         End Try
     End Sub
-    Private Function LoadTheFromDB(ByVal ID As Long) As Boolean
+    Private Function LoadFormFromDB(ByVal ID As Long) As Boolean
         Dim oConn As New OleDbConnection
         Dim myCommand As New OleDbCommand
         Dim myReader As OleDbDataReader
@@ -111,7 +111,7 @@ Public Class frmVMEditor
                 bReturn = True
             End If
         Catch ex As Exception
-            ErrorReporting.WriteToErrorLog(msModuleName, "LoadTheFromDB", ex.Message, Erl())
+            ErrorReporting.WriteToErrorLog(msModuleName, "LoadFormFromDB", ex.Message, Erl())
         Finally
             myCommand.Dispose()
             myCommand = Nothing

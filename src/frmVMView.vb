@@ -196,7 +196,7 @@ Public Class frmVmView
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub EditTheVMProperstiesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditTheVMProperstiesToolStripMenuItem.Click
+    Private Sub EditTheVMPropertiesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditTheVMPropertiesToolStripMenuItem.Click
         Try
             If ListView1.SelectedItems.Count > 0 Then
                 ' Passes the hidden VM ID (SubItems(0)) and the task ID (SubItems(1)).
@@ -234,7 +234,7 @@ Public Class frmVmView
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub FrefreshTheListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FrefreshTheListToolStripMenuItem.Click
+    Private Sub RefreshTheListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTheListToolStripMenuItem.Click
         Call LoadTheList()
     End Sub
 

@@ -43,12 +43,12 @@ Partial Class frmVmView
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.AddANewTaskToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditTheTaskToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditTheVMProperstiesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.EditTheVMPropertiesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator()
         Me.BackupthisVMrightnowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BrowseTargetFolderToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripSeparator()
-        Me.FrefreshTheListToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RefreshTheListToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripSeparator()
         Me.CancelToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
@@ -161,7 +161,7 @@ Partial Class frmVmView
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddANewTaskToolStripMenuItem, Me.EditTheTaskToolStripMenuItem, Me.EditTheVMProperstiesToolStripMenuItem, Me.ToolStripMenuItem1, Me.BackupthisVMrightnowToolStripMenuItem, Me.BrowseTargetFolderToolStripMenuItem, Me.ToolStripMenuItem2, Me.FrefreshTheListToolStripMenuItem, Me.ToolStripMenuItem3, Me.CancelToolStripMenuItem})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddANewTaskToolStripMenuItem, Me.EditTheTaskToolStripMenuItem, Me.EditTheVMPropertiesToolStripMenuItem, Me.ToolStripMenuItem1, Me.BackupthisVMrightnowToolStripMenuItem, Me.BrowseTargetFolderToolStripMenuItem, Me.ToolStripMenuItem2, Me.RefreshTheListToolStripMenuItem, Me.ToolStripMenuItem3, Me.CancelToolStripMenuItem})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(211, 176)
         '
@@ -177,11 +177,11 @@ Partial Class frmVmView
         Me.EditTheTaskToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
         Me.EditTheTaskToolStripMenuItem.Text = "Edit The Task"
         '
-        'EditTheVMProperstiesToolStripMenuItem
+        'EditTheVMPropertiesToolStripMenuItem
         '
-        Me.EditTheVMProperstiesToolStripMenuItem.Name = "EditTheVMProperstiesToolStripMenuItem"
-        Me.EditTheVMProperstiesToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
-        Me.EditTheVMProperstiesToolStripMenuItem.Text = "Edit the VM Propersties"
+        Me.EditTheVMPropertiesToolStripMenuItem.Name = "EditTheVMPropertiesToolStripMenuItem"
+        Me.EditTheVMPropertiesToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
+        Me.EditTheVMPropertiesToolStripMenuItem.Text = "Edit the VM Propersties"
         '
         'ToolStripMenuItem1
         '
@@ -205,11 +205,11 @@ Partial Class frmVmView
         Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
         Me.ToolStripMenuItem2.Size = New System.Drawing.Size(207, 6)
         '
-        'FrefreshTheListToolStripMenuItem
+        'RefreshTheListToolStripMenuItem
         '
-        Me.FrefreshTheListToolStripMenuItem.Name = "FrefreshTheListToolStripMenuItem"
-        Me.FrefreshTheListToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
-        Me.FrefreshTheListToolStripMenuItem.Text = "Refresh the List"
+        Me.RefreshTheListToolStripMenuItem.Name = "RefreshTheListToolStripMenuItem"
+        Me.RefreshTheListToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
+        Me.RefreshTheListToolStripMenuItem.Text = "Refresh the List"
         '
         'ToolStripMenuItem3
         '
@@ -263,12 +263,12 @@ Partial Class frmVmView
     Friend WithEvents lblSeconds As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents AddANewTaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditTheTaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditTheVMProperstiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditTheVMPropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents BackupthisVMrightnowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents CancelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FrefreshTheListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshTheListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel3 As System.Windows.Forms.ToolStripStatusLabel

@@ -12,7 +12,7 @@ Module modPowershell
     ''' <summary>
     ''' Runs the backup script in its own runspace and returns its output, one object per line.
     ''' </summary>
-    Public Function RunPowersellScript(VMName As String, TargetFolder As String, Optional CompressionLevel As Integer = 5, Optional AutoDelete As String = "Never") As String
+    Public Function RunPowershellScript(VMName As String, TargetFolder As String, Optional CompressionLevel As Integer = 5, Optional AutoDelete As String = "Never") As String
 
         Dim sResults As String = ""
         Dim oRunSpace As Runspace = Nothing
@@ -56,12 +56,12 @@ Module modPowershell
         Catch ex As Exception
             ' Any failure is logged and an empty string is returned, so callers cannot tell a
             ' failure from a run that produced no output.
-            Call WriteToErrorLog(msModuleName, "RunPowersellScript", ex.Message, Erl)
+            Call WriteToErrorLog(msModuleName, "RunPowershellScript", ex.Message, Erl)
         Finally
             If oRunSpace IsNot Nothing Then oRunSpace.Dispose()
         End Try
 
-        RunPowersellScript = sResults
+        RunPowershellScript = sResults
 
     End Function
     Public Function LoadScript(filename As String) As String
@@ -83,7 +83,7 @@ Module modPowershell
             sResults = oStringBuilder.ToString()
 
         Catch ex As Exception
-            Call WriteToErrorLog(msModuleName, "RunPowersellScript", ex.Message, Erl)
+            Call WriteToErrorLog(msModuleName, "RunPowershellScript", ex.Message, Erl)
         End Try
 
         ' Returns an empty string when the file cannot be read.

@@ -40,10 +40,10 @@ Module modSchedule
 
             StartingDate = StartingDate.Date
             Dim hours As Integer = RunAt.TimeOfDay.Hours
-            Dim mintusutes As Integer = RunAt.TimeOfDay.Minutes
+            Dim minutes As Integer = RunAt.TimeOfDay.Minutes
             Dim seconds As Integer = 0
 
-            Dim oTimeSpan As New TimeSpan(hours, mintusutes, seconds)
+            Dim oTimeSpan As New TimeSpan(hours, minutes, seconds)
             Dim FirstPossibleDate As Date = StartingDate.Add(oTimeSpan)
             Dim possibleRun As Date = FirstPossibleDate
             For x = 0 To 10000 '10,000 days just to be safe

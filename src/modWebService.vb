@@ -127,7 +127,7 @@ Module modWebService
         Return iResult
     End Function
 
-    Public Function UpdateMirroResultOnServer(MirrorResult As String, IdOnServer As Long) As Boolean
+    Public Function UpdateMirrorResultOnServer(MirrorResult As String, IdOnServer As Long) As Boolean
         Dim iResult As Boolean = False
         Try
             Dim values As New Collections.Specialized.NameValueCollection()

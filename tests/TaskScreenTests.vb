@@ -64,7 +64,7 @@ Public Class TaskScreenTests
                                     d.txtVmName.Text = "vm9"
                                     d.cmdSave.PerformClick()
                                 End Sub)
-        f.EditTheVMProperstiesToolStripMenuItem.PerformClick()
+        f.EditTheVMPropertiesToolStripMenuItem.PerformClick()
         Assert.AreEqual("LightPink", sPink)
         Assert.AreEqual({"vm9"}, Names(f.ListView1, 3))
         Assert.AreEqual(lTask, Query("SELECT tblTasks_ID FROM tblVMs").Rows(0)(0))
@@ -97,7 +97,7 @@ Public Class TaskScreenTests
         WhenShown(Of frmEditTask)(Sub(d)
                                       d.cmdNone.PerformClick()
                                       asSeen.Add(d.lblNextRun.Text & "|" & d.lblRunON.BackColor.Name)
-                                      d.dpStaringOn.Value = New Date(2030, 1, 1)
+                                      d.dpStartingOn.Value = New Date(2030, 1, 1)
                                       d.dpRunAt.Value = New Date(2030, 1, 1, 22, 15, 0)
                                       d.cboRunEveryWeek.Text = "2"
                                       d.chkWednesday.Checked = True
