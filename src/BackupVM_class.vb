@@ -34,7 +34,7 @@ Public Class BackupVM_class
     End Property
     ' This is the ID that is tied to the site in question. This is always the same per site
     Dim mlSiteIDOnServer As Long = 0
-    Public ReadOnly Property LogIDOnServer() As Long
+    Public ReadOnly Property SiteIDOnServer() As Long
         Get
             Return mlSiteIDOnServer
         End Get

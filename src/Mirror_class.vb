@@ -49,21 +49,21 @@ Public Class Mirror_class
         Try
             Dim bCopyOK As Boolean
             Dim dr As DataRow
-            Dim siteIdOnServer As Object
-            Dim lVmIdLocal As Long
+            Dim logIdOnServer As Object
+            Dim lLogIdLocal As Long
             Dim MySource As String
             Dim MyTarget As String
             Dim sResult As String
             For Each dr In moDT.Rows
                 sResult = "Not Needed"
-                lVmIdLocal = dr("LocalID")
-                siteIdOnServer = dr("ServerID")
+                lLogIdLocal = dr("LocalID")
+                logIdOnServer = dr("ServerID")
 
                 sResult = "In Progress"
                 WriteToProgramLog("Starting Mirror")
-                WriteToProgramLog("Sending Mirror Starting on Server at ID: " & siteIdOnServer & ", Local ID: " & lVmIdLocal)
+                WriteToProgramLog("Sending Mirror Starting on Server at ID: " & logIdOnServer & ", Local ID: " & lLogIdLocal)
                 ' Update web server indicating in progress
-                UpdateMirrorResultOnServer(sResult, siteIdOnServer)
+                UpdateMirrorResultOnServer(sResult, logIdOnServer)
                 MySource = dr("SourceFolder") & "\" & dr("FileName")
                 MyTarget = dr("TargetFolder") & "\" & dr("FileName")
                 ' First delete old files from Mirror
@@ -71,8 +71,8 @@ Public Class Mirror_class
                     ' All is well, handle accodrdingly
                 End If
                 bCopyOK = CopyMyFile(MySource, MyTarget)
-                SetValueToField("tblLogs", lVmIdLocal, "MirrorWorked", bCopyOK)
-                SetValueToField("tblLogs", lVmIdLocal, "MirrorTarget", MyTarget)
+                SetValueToField("tblLogs", lLogIdLocal, "MirrorWorked", bCopyOK)
+                SetValueToField("tblLogs", lLogIdLocal, "MirrorTarget", MyTarget)
                 If bCopyOK Then
                     sResult = "Successful"
                     ExecuteMirror = True
@@ -80,12 +80,12 @@ Public Class Mirror_class
                     sResult = "Failed"
                 End If
                 ' Update in DB table for Veeam backup structure
-                SetValueToField("tblVMs", lVmIdLocal, "Status", "Mirror " & sResult)
+                SetValueToField("tblVMs", lLogIdLocal, "Status", "Mirror " & sResult)
                 My.Application.DoEvents()
                 ' Update the status on the web server
 
 
-                UpdateMirrorResultOnServer(sResult, siteIdOnServer)
+                UpdateMirrorResultOnServer(sResult, logIdOnServer)
 
 
             Next

@@ -22,7 +22,7 @@ Public Class ScheduledTask
     Private msActiveVmName As String = ""
     Private msActiveVmTarget As String = ""
     Private msActiveFileNameOnHD As String = ""
-    Private miActiveDaysToKeep As Integer = Nothing
+    Private miActiveCopiesToKeep As Integer = Nothing
 
     Private msVmNameReformated As String = ""
     Private mbBackupWorked As Boolean = Nothing
@@ -137,7 +137,7 @@ Public Class ScheduledTask
 
                 msActiveVmName = moTask.VMs(i).VMName
                 msActiveVmTarget = moTask.VMs(i).TargetFolder
-                miActiveDaysToKeep = moTask.VMs(i).CopiesToKeep
+                miActiveCopiesToKeep = moTask.VMs(i).CopiesToKeep
 
                 ' '/', '%' and ':' become '_' so the name can be used in the batch file name and
                 ' in the search patterns of MyFileSize and CleanUpOldFiles.
@@ -239,7 +239,7 @@ Public Class ScheduledTask
                             dtMirror.Rows.Add(drNewMirrorRow)
                         End If
 
-                        WriteToProgramLog("Deleting old files, keeping " & miActiveDaysToKeep)
+                        WriteToProgramLog("Deleting old files, keeping " & miActiveCopiesToKeep)
 
                         CleanUpOldFiles()
 
@@ -415,7 +415,7 @@ Public Class ScheduledTask
 
         Try
 
-            ' Files are sorted newest first by CreationTime, and the first miActiveDaysToKeep are
+            ' Files are sorted newest first by CreationTime, and the first miActiveCopiesToKeep are
             ' kept. For example, with 3 to keep and 5 files, the 2 oldest are deleted. With 0 to
             ' keep, every matching file is deleted, including the new one.
             dt.DefaultView.Sort = "FileDate DESC"
@@ -426,7 +426,7 @@ Public Class ScheduledTask
 
                 x += 1
 
-                If x > miActiveDaysToKeep Then
+                If x > miActiveCopiesToKeep Then
 
                     Dim sFileToDel As String = msActiveVmTarget & "\" & drv("FileName")
 

@@ -213,7 +213,7 @@ Public Class frmVMEditor
             ErrorReporting.WriteToErrorLog(msModuleName, "cmdMirror_Click", ex.Message, Erl())
         End Try
     End Sub
-    Private Sub frmEditVM_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmVMEditor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
     ''' <summary>

@@ -25,7 +25,7 @@ Public Class frmVmView
         Dim oDbConnection As New OleDbConnection
         Dim oDbCommand As New OleDbCommand
         Dim oDbDataReader As Data.OleDb.OleDbDataReader
-        Dim msSQL As String
+        Dim sSQL As String
         Dim oItem As ListViewItem
         
         Try
@@ -38,17 +38,17 @@ Public Class frmVmView
             If modDatabases.ConnectToDatabase(oDbConnection, "") = True Then
 
                 'Select the VMs of all enabled tasks.
-                msSQL = ""
+                sSQL = ""
                 ' The field names here must match the reader lookups in the loop below.
-                msSQL &= " SELECT tblTasks.TaskName, tblVMs.ID, tblVMs.tblTasks_ID, tblVMs.VMName, tblVMs.TargetFolder, tblVMs.Status, tblVMs.DateTimeStarted, tblVMs.DateTimeEnded "
-                msSQL &= " FROM tblTasks INNER JOIN tblVMs ON tblTasks.ID = tblVMs.tblTasks_ID  "
-                msSQL &= " WHERE tblTasks.Enabled = True "
+                sSQL &= " SELECT tblTasks.TaskName, tblVMs.ID, tblVMs.tblTasks_ID, tblVMs.VMName, tblVMs.TargetFolder, tblVMs.Status, tblVMs.DateTimeStarted, tblVMs.DateTimeEnded "
+                sSQL &= " FROM tblTasks INNER JOIN tblVMs ON tblTasks.ID = tblVMs.tblTasks_ID  "
+                sSQL &= " WHERE tblTasks.Enabled = True "
                 ' Rows arrive grouped by task and then by VM. Each refresh rebuilds the list in
                 ' this order.
-                msSQL &= " ORDER BY TaskName, VMName "
+                sSQL &= " ORDER BY TaskName, VMName "
 
                 'Now, load the Reader and fill the grid with all of the values....
-                oDbCommand = New OleDbCommand(msSQL, oDbConnection)
+                oDbCommand = New OleDbCommand(sSQL, oDbConnection)
                 oDbDataReader = oDbCommand.ExecuteReader
 
                 'Loop through rows and read them into the listview.

@@ -119,7 +119,7 @@ Module modDatabases
 
 
     Public Function GetIdFromCommand(ByRef MyCommand As Object) As Long
-        Dim lID As String = 0
+        Dim lID As Long = 0
         Try
             Dim sSQL As String = "Select @@Identity"
             MyCommand.CommandText = sSQL

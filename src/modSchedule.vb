@@ -2,7 +2,7 @@ Imports System.ServiceProcess
 Imports System.Timers
 Module modSchedule
     Private msModuleName As String = "modSchedule"
-    Private goScheduleXMLFile As String = My.Application.Info.DirectoryPath & "\Schedules.xml"
+    Private msScheduleXMLFile As String = My.Application.Info.DirectoryPath & "\Schedules.xml"
 
 
     ''' <summary>

@@ -250,14 +250,14 @@ Module modServices
             Dim outParams As System.Management.ManagementBaseObject = moi.InvokeMethod("ChangeStartMode", inParams, Nothing)
 
             ' Check the Return Value For Success/Fail (0 = success)
-            Dim iStartMode As Integer = System.Convert.ToInt32(outParams("returnValue"))
+            Dim iReturnValue As Integer = System.Convert.ToInt32(outParams("returnValue"))
 
             ' A non-zero code is turned into an exception so it goes through the same logging as
             ' WMI errors.
-            If iStartMode = 0 Then
+            If iReturnValue = 0 Then
                 ' Success
             Else
-                Throw New System.Exception("ChangeStartMode method error code " & CStr(iStartMode))
+                Throw New System.Exception("ChangeStartMode method error code " & CStr(iReturnValue))
             End If
         Catch ex As Exception
             ErrorReporting.WriteToErrorLog(msModuleName, "ServiceChangeStartMode", ex.Message, Erl())
@@ -287,26 +287,26 @@ Module modServices
     ''' <summary>
     ''' Maps a status to display text; any value not listed gives "Error".
     ''' </summary>
-    Public Function ReturnServiceName(ByVal iState As ServiceProcess.ServiceControllerStatus) As String
-        ReturnServiceName = ""
+    Public Function ReturnServiceStatus(ByVal iState As ServiceProcess.ServiceControllerStatus) As String
+        ReturnServiceStatus = ""
         Try
             Select Case iState
                 Case ServiceProcess.ServiceControllerStatus.ContinuePending
-                    ReturnServiceName = "Continue Pending"
+                    ReturnServiceStatus = "Continue Pending"
                 Case ServiceProcess.ServiceControllerStatus.Paused
-                    ReturnServiceName = "Paused"
+                    ReturnServiceStatus = "Paused"
                 Case ServiceProcess.ServiceControllerStatus.PausePending
-                    ReturnServiceName = "Pause Pending"
+                    ReturnServiceStatus = "Pause Pending"
                 Case ServiceProcess.ServiceControllerStatus.Running
-                    ReturnServiceName = "Running"
+                    ReturnServiceStatus = "Running"
                 Case ServiceProcess.ServiceControllerStatus.StartPending
-                    ReturnServiceName = "Start Pending"
+                    ReturnServiceStatus = "Start Pending"
                 Case ServiceProcess.ServiceControllerStatus.Stopped
-                    ReturnServiceName = "Stopped"
+                    ReturnServiceStatus = "Stopped"
                 Case ServiceProcess.ServiceControllerStatus.StopPending
-                    ReturnServiceName = "Stop Pending"
+                    ReturnServiceStatus = "Stop Pending"
                 Case Else
-                    ReturnServiceName = "Error"
+                    ReturnServiceStatus = "Error"
             End Select
         Catch ex As Exception
             Debug.Print(ex.Message)

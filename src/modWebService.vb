@@ -64,7 +64,7 @@ Module modWebService
     End Function
 
     Public Function WebUpdateMySite(ID As Long, ByRef SiteName As String) As Boolean
-        Dim iResult As Boolean = False
+        Dim bResult As Boolean = False
         Try
             If ID > 0 Then
                 Dim values As New Collections.Specialized.NameValueCollection()
@@ -72,13 +72,13 @@ Module modWebService
                 values.Add("PcName", My.Computer.Name.ToString)
                 values.Add("LoaderVersion", My.Application.Info.Version.ToString)
                 If MakeZeroIfNull(RESTUpdate("tblsites", ID, values), "") = 1 Then
-                    iResult = True
+                    bResult = True
                 End If
             End If
         Catch ex As Exception
             Debug.Print(ex.Message)
         End Try
-        Return iResult
+        Return bResult
     End Function
 
     Public Function InsertMyLogEntryOnServer(MySiteID As Long, BackupLog As String, BackupResult As String, MirrorResult As String) As Long
@@ -104,7 +104,7 @@ Module modWebService
     End Function
 
     Public Function UpdateMyServerEntry(MySiteID As Long, BackupLog As String, BackupResult As String, MirrorResult As String, IdOnServer As Long) As Boolean
-        Dim iResult As Boolean = False
+        Dim bResult As Boolean = False
         Try
             If MySiteID > 0 Then
                 Dim values As New Collections.Specialized.NameValueCollection()
@@ -118,31 +118,31 @@ Module modWebService
                 values.Add("ExpiresOn", "")
                 values.Add("DateModified", Format(Now(), "yyyy\/MM\/dd HH:mm:ss"))
                 If MakeZeroIfNull(RESTUpdate("tblentries", IdOnServer, values), "") = 1 Then
-                    iResult = True
+                    bResult = True
                 End If
             End If
         Catch ex As Exception
             Debug.Print(ex.Message)
         End Try
-        Return iResult
+        Return bResult
     End Function
 
     Public Function UpdateMirrorResultOnServer(MirrorResult As String, IdOnServer As Long) As Boolean
-        Dim iResult As Boolean = False
+        Dim bResult As Boolean = False
         Try
             Dim values As New Collections.Specialized.NameValueCollection()
             values.Add("MirrorResult", MirrorResult)
             If MakeZeroIfNull(RESTUpdate("tblentries", IdOnServer, values), "") = 1 Then
-                iResult = True
+                bResult = True
             End If
         Catch ex As Exception
             Debug.Print(ex.Message)
         End Try
-        Return iResult
+        Return bResult
     End Function
 
     Public Function RESTCheck() As Boolean
-        Dim iResult As Boolean = False
+        Dim bResult As Boolean = False
         Try
             Dim URI As String = gsWebServiceServer & "check.php"
             Using wc As New System.Net.WebClient
@@ -152,14 +152,14 @@ Module modWebService
                 Dim sResult As String = wc.DownloadString(URI)
                 If sResult = "2" Then
                     iCheck = 5
-                    iResult = True
+                    bResult = True
                 Else
                     iCheck = iCheck - 1
                     If iCheck <= 0 Then
                         iCheck = 5
                         Exit Function
                     End If
-                    iResult = RESTCheck()
+                    bResult = RESTCheck()
                 End If
             End Using
         Catch ex As Exception
@@ -168,10 +168,10 @@ Module modWebService
                 iCheck = 5
                 Exit Function
             End If
-            iResult = RESTCheck()
+            bResult = RESTCheck()
             WriteToErrorLog(msModuleName, "RESTCheck", ex.Message, 0)
         End Try
-        Return iResult
+        Return bResult
     End Function
 
     Function ValidateRemoteCertificate(sender As Object, certificate As Object, chain As Object, sslPolicyErrors As Object, Optional Object1 As Object = Nothing, Optional Object2 As Object = Nothing, Optional Object3 As Object = Nothing, Optional Object4 As Object = Nothing, Optional Object5 As Object = Nothing, Optional Object6 As Object = Nothing) As Boolean

@@ -125,7 +125,7 @@ Module modWindows
 
 #Region "RunMyProcess"
     Public Function RunMyProcessAndReturnText(ByVal sProcToRun As String, ByVal sArgument As String, ByRef sTextReturned As String, _
-                                    Optional ByVal TimeOutInSeconds As Long = 240 * 60 * 15) As Boolean
+                                    Optional ByVal TimeOutInMS As Long = 240 * 60 * 15) As Boolean
 
         Dim bSuccess As Boolean = False
         Try
@@ -147,7 +147,7 @@ Module modWindows
             End Try
             ' Write out the output
             sTextReturned = p.StandardOutput.ReadToEnd()
-            p.WaitForExit(TimeOutInSeconds) ' Wait until exe is closed
+            p.WaitForExit(TimeOutInMS) ' Wait until exe is closed
             p.Dispose()
             p = Nothing
             ' True means the process started and its output was read. The exit code is not
