@@ -4,7 +4,6 @@ Imports System.Data.OleDb
 Module modDatabases
 
     Private msModuleName As String = "modDatabases"
-    Private ModuleNameForErrorReporting As String = "modDatabases"
 
     ''' <summary>
     ''' Every helper opens this file unless ConnectToDatabase is given another path; it sits in the
@@ -38,7 +37,7 @@ Module modDatabases
                 End If
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "ConnectToDatabase", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "ConnectToDatabase", ex.Message, Erl())
         End Try
     End Function
 
@@ -82,7 +81,7 @@ Module modDatabases
                 FormToDatabase = "'" & FormToDatabase & "'"
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "FormToDatabase", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "FormToDatabase", ex.Message, Erl())
         End Try
     End Function
 
@@ -108,7 +107,7 @@ Module modDatabases
                 DeleteMyRow = True
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "DeleteMyRow", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "DeleteMyRow", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -125,7 +124,7 @@ Module modDatabases
             MyCommand.CommandText = sSQL
             lID = MakeZeroIfNull(MyCommand.ExecuteScalar(), "")
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "GetIdFromCommand", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "GetIdFromCommand", ex.Message, Erl())
         End Try
         Return lID
     End Function
@@ -136,7 +135,7 @@ Module modDatabases
         Try
             If bValue = True Then BooleanToNumber = 1
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "BooleanToNumber", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "BooleanToNumber", ex.Message, Erl())
         End Try
     End Function
 
@@ -153,7 +152,7 @@ Module modDatabases
                 DateToDB = DBNull.Value
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "DateToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "DateToDB", ex.Message, Erl())
         End Try
     End Function
 
@@ -173,7 +172,7 @@ Module modDatabases
                 StringToDB = sString
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "StringToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "StringToDB", ex.Message, Erl())
         End Try
     End Function
 
@@ -203,7 +202,7 @@ Module modDatabases
             End Using
             AddUpTimeToLog = True
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddUpTimeToLog", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddUpTimeToLog", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -237,7 +236,7 @@ Module modDatabases
             End Using
             AddSiteToDB = True
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddSiteToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddSiteToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -286,7 +285,7 @@ Module modDatabases
             End Using
             AddProcessesInfoToDB = True
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddProcessesInfoToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddProcessesInfoToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -337,7 +336,7 @@ Module modDatabases
             End Using
             AddServicesInfoToDB = True
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddServicesInfoToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddServicesInfoToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -396,7 +395,7 @@ Module modDatabases
             End Using
             AddEntryToDB = True
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddEntryToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddEntryToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -449,7 +448,7 @@ Module modDatabases
             If ReturnID <> 0 Then bSelectResult = True
 
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "GetRowID", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "GetRowID", ex.Message, Erl())
             Exit Try
         Finally
             MyCommand.Dispose()
@@ -485,7 +484,7 @@ Module modDatabases
             End If
         Catch ex As Exception
             UpdateEnableDisable = False
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "UpdateEnableDisable", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "UpdateEnableDisable", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -527,7 +526,7 @@ Module modDatabases
                 End Using
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddLogEntryToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddLogEntryToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -574,7 +573,7 @@ Module modDatabases
 190:            UpdateLogEntryToDB = True
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "UpdateLogEntryToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "UpdateLogEntryToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing
@@ -619,7 +618,7 @@ Module modDatabases
 190:            TestAddLogEntryToDB = True
             End If
         Catch ex As Exception
-            Call ErrorReporting.WriteToErrorLog(ModuleNameForErrorReporting, "AddLogEntryToDB", ex.Message, Erl())
+            Call ErrorReporting.WriteToErrorLog(msModuleName, "AddLogEntryToDB", ex.Message, Erl())
         Finally
             MyCommand.Dispose()
             MyCommand = Nothing

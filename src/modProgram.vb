@@ -3,7 +3,6 @@ Module modProgram
     Public gsSiteName As String = ""
     Public gsRunBackupAt As String = "19:01:02:"
     Public giAllowedHoursForBackup As Integer = 60
-    Public gsPathOfVeeamZipPS1 As String = My.Application.Info.DirectoryPath & "\VeeamZIP.ps1"
     Public gsPathOfPowershell As String = Environment.GetFolderPath(Environment.SpecialFolder.System) & "\WindowsPowerShell\v1.0\powershell.exe"
     Public gsLogFile As String = My.Application.Info.DirectoryPath & "\Log.log"
 
