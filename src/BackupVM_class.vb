@@ -123,7 +123,6 @@ Public Class BackupVM_class
                 Else
                     Directory.CreateDirectory(sBatPath)
                 End If
-                sFileContent = ""
                 msVmNameReformated = moVmObject.VMName.Replace("/", "_").Replace("%", "_").Replace(":", "_")
                 sFileContent = "Call " & gsPathOfPowershell & " " & DoubleQuoteMyPath(gsVeeamZipPs1Path) & " -VM """ & SingleQuoteMyPath(moVmObject.VMName) & """ -Destination """ & SingleQuoteMyPath(moVmObject.TargetFolder) & """ -AutoDelete """ & moVmObject.AutoDelete & """ -Compression " & moVmObject.CompressionLevel & " -DisableQuiesce $" & moVmObject.DisableQuiesce.ToString.ToLower & " " & Environment.NewLine
 

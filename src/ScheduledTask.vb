@@ -133,7 +133,7 @@ Public Class ScheduledTask
 
             For i = 0 To moTask.VMs.Length - 1
 
-                lActiveVmID = MakeZeroIfNull(moTask.VMs(i).ID, "")
+                lActiveVmID = moTask.VMs(i).ID
 
                 msActiveVmName = moTask.VMs(i).VMName
                 msActiveVmTarget = moTask.VMs(i).TargetFolder
@@ -180,8 +180,6 @@ Public Class ScheduledTask
 
                     WriteToProgramLog("Local Entry ID: " & lLogID & " _ Server Log ID: " & lServerLogEntryID)
 
-                    sBatching = ""
-
                     ' VM name and destination are single-quoted for PowerShell and then wrapped in
                     ' double quotes for the batch line.
                     sBatching = "Call " & gsPathOfPowershell & " " & DoubleQuoteMyPath(gsVeeamZipPs1Path) & " -VM " & Chr(34) & SingleQuoteMyPath(moTask.VMs(i).VMName) & Chr(34) & " -Destination " & Chr(34) & SingleQuoteMyPath(moTask.VMs(i).TargetFolder) & Chr(34) & " -AutoDelete " & Chr(34) & moTask.VMs(i).AutoDelete & Chr(34) & " -Compression " & moTask.VMs(i).CompressionLevel & vbNewLine
@@ -223,7 +221,7 @@ Public Class ScheduledTask
 
                         UpdateMyServerEntry(lActiveServerSiteID, msReturnedText, sStatusForWebserver, "Will Follow", lServerLogEntryID)
 
-                        SetValueToField("tblVMs", MakeZeroIfNull(moTask.VMs(i).ID, ""), "Status", ReturnStatusMessage(StatusMessages_e.Completed))
+                        SetValueToField("tblVMs", lActiveVmID, "Status", ReturnStatusMessage(StatusMessages_e.Completed))
 
                         SetValueToField("tblVMs", lActiveVmID, "DateTimeEnded", Format(Now(), "yyyy-MM-dd HH:mm:ss"))
 

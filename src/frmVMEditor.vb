@@ -153,15 +153,15 @@ Public Class frmVMEditor
                 ' order the placeholders appear. Both statements above list them in the same
                 ' order, so this one block serves both.
                 With myCommand
-                    .Parameters.AddWithValue("@VMName", CStr(txtVmName.Text))
-                    .Parameters.AddWithValue("@AutoDelete", CStr(cboAutoDelete.Text))
-                    .Parameters.AddWithValue("@CompressionLevel", CStr(txtCompressionLevel.Text))
-                    .Parameters.AddWithValue("@DisableQuiesce", CBool(rbDisableQuiesceYes.Checked))
-                    .Parameters.AddWithValue("@TargetFolder", CStr(txtTargetFolder.Text))
-                    .Parameters.AddWithValue("@CopiesToKeep", CStr(txtCopiesToKeep.Text))
-                    .Parameters.AddWithValue("@DoMirror", CBool(rbMirrorYes.Checked))
-                    .Parameters.AddWithValue("@MirrorTarget", CStr(txtMirror.Text))
-                    .Parameters.AddWithValue("@OrderNumber", CStr(lblOrderNumber.Text))
+                    .Parameters.AddWithValue("@VMName", txtVmName.Text)
+                    .Parameters.AddWithValue("@AutoDelete", cboAutoDelete.Text)
+                    .Parameters.AddWithValue("@CompressionLevel", txtCompressionLevel.Text)
+                    .Parameters.AddWithValue("@DisableQuiesce", rbDisableQuiesceYes.Checked)
+                    .Parameters.AddWithValue("@TargetFolder", txtTargetFolder.Text)
+                    .Parameters.AddWithValue("@CopiesToKeep", txtCopiesToKeep.Text)
+                    .Parameters.AddWithValue("@DoMirror", rbMirrorYes.Checked)
+                    .Parameters.AddWithValue("@MirrorTarget", txtMirror.Text)
+                    .Parameters.AddWithValue("@OrderNumber", lblOrderNumber.Text)
                 End With
                 myCommand.ExecuteNonQuery()
                 bReturn = True

@@ -54,7 +54,7 @@ Module modWebService
         Try
             Dim values As New Collections.Specialized.NameValueCollection()
             values.Add("SiteName", SiteName)
-            values.Add("PcName", My.Computer.Name.ToString)
+            values.Add("PcName", My.Computer.Name)
             values.Add("LoaderVersion", My.Application.Info.Version.ToString)
             lNewID = MakeZeroIfNull(RESTInsert("tblsites", values), "")
         Catch ex As Exception
@@ -69,7 +69,7 @@ Module modWebService
             If ID > 0 Then
                 Dim values As New Collections.Specialized.NameValueCollection()
                 values.Add("SiteName", SiteName)
-                values.Add("PcName", My.Computer.Name.ToString)
+                values.Add("PcName", My.Computer.Name)
                 values.Add("LoaderVersion", My.Application.Info.Version.ToString)
                 If MakeZeroIfNull(RESTUpdate("tblsites", ID, values), "") = 1 Then
                     bResult = True
@@ -92,7 +92,7 @@ Module modWebService
                 values.Add("BackupResult", BackupResult)
                 values.Add("MirrorResult", MirrorResult)
                 values.Add("BackupType", "FULL")
-                values.Add("BackupSet", CStr(0))
+                values.Add("BackupSet", "0")
                 values.Add("ExpiresOn", "")
                 values.Add("DateModified", Format(Now(), "yyyy\/MM\/dd HH:mm:ss"))
                 lNewID = MakeZeroIfNull(RESTInsert("tblentries", values), "")
@@ -114,7 +114,7 @@ Module modWebService
                 values.Add("BackupResult", BackupResult)
                 values.Add("MirrorResult", MirrorResult)
                 values.Add("BackupType", "FULL")
-                values.Add("BackupSet", CStr(0))
+                values.Add("BackupSet", "0")
                 values.Add("ExpiresOn", "")
                 values.Add("DateModified", Format(Now(), "yyyy\/MM\/dd HH:mm:ss"))
                 If MakeZeroIfNull(RESTUpdate("tblentries", IdOnServer, values), "") = 1 Then
@@ -276,8 +276,6 @@ Module modWebService
                             dt.Columns.Add(asFields(y))
                         Next
                     Else
-                        Dim drNewRow As DataRow
-                        drNewRow = dt.NewRow
                         dt.Rows.Add(asFields)
                     End If
                 Next

@@ -1,8 +1,6 @@
 Imports System.Management
 Module modWindows
     Private msModuleName As String = "modWindows"
-    Private msSourceFile As String = ""
-    Private msTargetFile As String = ""
     ''' <summary>
     ''' Creates the target folder, then copies. Returns True only when xcopy leaves a file at
     ''' sTargetPath with the same size as the source. A target path with no backslash throws in
@@ -49,12 +47,10 @@ Module modWindows
         Try
 
             Dim sPath As String = sTarget.Substring(0, InStrRev(sTarget, "\"))
-            msSourceFile = sSource
-            msTargetFile = sPath
 
             ' Blocks until xcopy exits or 240*60*1000 = 14,400,000 ms (4 hours) pass. The checks
             ' below run either way.
-            Call Shell("xcopy /y " & DoubleQuoteMyPath(msSourceFile) & " " & DoubleQuoteMyPath(msTargetFile), AppWinStyle.NormalFocus, True, 240 * 60 * 1000)
+            Call Shell("xcopy /y " & DoubleQuoteMyPath(sSource) & " " & DoubleQuoteMyPath(sPath), AppWinStyle.NormalFocus, True, 240 * 60 * 1000)
             Wait(2)
             If System.IO.File.Exists(sTarget) = True Then
                 Dim fSource As System.IO.FileInfo = New System.IO.FileInfo(sSource)
