@@ -129,12 +129,12 @@ Public Class frmEditTask
                 'Loop an Array
                 For I As Integer = 0 To saVMs.Length - 1
                     'look if the name in the listView is alrwady in the array
-                    If saVMs(I) = vmSubItem.SubItems(1).Text.ToUpper Then
+                    If saVMs(I) = vmSubItem.SubItems(VmCol.VmName).Text.ToUpper Then
                         lblDupeWarning.Visible = True
                         Exit Sub
                     End If
                 Next I
-                saVMs(iRows) = vmSubItem.SubItems(1).Text.ToUpper
+                saVMs(iRows) = vmSubItem.SubItems(VmCol.VmName).Text.ToUpper
                 iRows += 1
             Next vmSubItem
         Catch ex As Exception
@@ -521,7 +521,7 @@ Public Class frmEditTask
             If lstVmToBackup.SelectedItems.Count > 0 Then
                 Dim lTaskID As Long = MakeZeroIfNull(lblID.Text, "")
                 ' Only the first selected VM is backed up, even when several rows are selected.
-                Dim lVmID As Long = MakeZeroIfNull(lstVmToBackup.SelectedItems(0).SubItems(0).Text, "")
+                Dim lVmID As Long = MakeZeroIfNull(lstVmToBackup.SelectedItems(0).SubItems(VmCol.ID).Text, "")
                 Dim obj As New ScheduledTask(lTaskID)
                 obj.ExecuteBackupNow("", lVmID)
                 WriteTextToFile(obj.ReturnedText, gsLogFile, False)
@@ -538,8 +538,7 @@ Public Class frmEditTask
     Private Sub BrowseTargetFolderToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles BrowseTargetFolderToolStripMenuItem.Click
         Try
             If lstVmToBackup.SelectedItems.Count > 0 Then
-                ' Index 5 is the Target Folder column.
-                Dim sTargetFolder As String = lstVmToBackup.SelectedItems(0).SubItems(5).Text
+                Dim sTargetFolder As String = lstVmToBackup.SelectedItems(0).SubItems(VmCol.TargetFolder).Text
 
                 Process.Start(sTargetFolder & "\")
 

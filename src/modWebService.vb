@@ -6,7 +6,7 @@ Imports System.Net
 Module modWebService
     Dim msModuleName As String = "modWebService"
     Dim iRetryCount As Integer = 5
-    Dim iCheck As Integer = 5
+    Dim iCheck As Integer = iRetryCount
 
 #Region "Web Server Methods"
     Public Function GetMyID(TableName As String, NameOfField As String, ValueOfField As String)
@@ -151,12 +151,12 @@ Module modWebService
                 ServicePointManager.ServerCertificateValidationCallback = AddressOf ValidateRemoteCertificate
                 Dim sResult As String = wc.DownloadString(URI)
                 If sResult = "2" Then
-                    iCheck = 5
+                    iCheck = iRetryCount
                     bResult = True
                 Else
                     iCheck = iCheck - 1
                     If iCheck <= 0 Then
-                        iCheck = 5
+                        iCheck = iRetryCount
                         Exit Function
                     End If
                     bResult = RESTCheck()
@@ -165,7 +165,7 @@ Module modWebService
         Catch ex As Exception
             iCheck = iCheck - 1
             If iCheck <= 0 Then
-                iCheck = 5
+                iCheck = iRetryCount
                 Exit Function
             End If
             bResult = RESTCheck()
