@@ -27,10 +27,6 @@ Namespace Global.System.Management.Automation.Runspaces
 
     Public Class PipelineCommands
         Inherits Collection(Of Command)
-
-        Public Sub AddScript(sScript As String)
-            Add(New Command(sScript, True))
-        End Sub
     End Class
 
     Public Module RunspaceExtensions
