@@ -4,18 +4,18 @@ Module ErrorReporting
     ''' <summary>
     ''' Writes an error to error log file
     ''' </summary>
-    ''' <param name="sModulemName">do not use SAM, this is the Module Name</param>
+    ''' <param name="sModuleName">do not use SAM, this is the Module Name</param>
     ''' <param name="sRoutine">do not use .Name here</param>
     ''' <param name="sText">Just use ex.Message here</param>
     ''' <param name="ERL">use erl here</param>
     ''' <returns>true or false</returns>
-    Public Function WriteToErrorLog(ByVal sModulemName As String, ByVal sRoutine As String, ByVal sText As String, Optional ByVal ERL As Long = 0) As Boolean
+    Public Function WriteToErrorLog(ByVal sModuleName As String, ByVal sRoutine As String, ByVal sText As String, Optional ByVal ERL As Long = 0) As Boolean
         WriteToErrorLog = False
         Dim objWriter As IO.StreamWriter = Nothing
         Try
             Dim sErrorText As String = ""
             sErrorText &= "Date/Time: " & Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf
-            sErrorText &= "Module Name: " & sModulemName & vbCrLf
+            sErrorText &= "Module Name: " & sModuleName & vbCrLf
             sErrorText &= "Routine: " & sRoutine & vbCrLf
             sErrorText &= "Line Number: " & ERL & vbCrLf
             sErrorText &= "Message: " & sText & vbCrLf

@@ -2,7 +2,7 @@ Imports System.Threading
 Public Class frmCopy
     Private msModuleName As String = "frmCopy"
     Private msSource, msTarget As String
-    Private dProgress As Integer
+    Private iProgress As Integer
     Private bStop As Boolean = False
     Private mbOk As Boolean = False
     Private mbOkToClose As Boolean = False
@@ -54,17 +54,17 @@ Public Class frmCopy
     Private Sub DisplayTimeLeftToCopy()
         Try
 
-            ' Nothing is estimated until progress reaches 1%, which also keeps dProgress out of
+            ' Nothing is estimated until progress reaches 1%, which also keeps iProgress out of
             ' the divisor.
-            If dProgress > 0 Then
+            If iProgress > 0 Then
                 Dim lSecondsElapsed As Integer = 0
                 Dim dSecondsRemaining As Double = 0
                 Dim dSecondsPerPercent As Double
                 lSecondsElapsed = DateDiff(DateInterval.Second, mdStartOfCopy, Now())
                 ' For example 30 seconds at 20% gives 1.5 seconds per percent, so 80 x 1.5 = 120
                 ' seconds remain.
-                dSecondsPerPercent = lSecondsElapsed / dProgress
-                dSecondsRemaining = (100 - dProgress) * dSecondsPerPercent
+                dSecondsPerPercent = lSecondsElapsed / iProgress
+                dSecondsRemaining = (100 - iProgress) * dSecondsPerPercent
 
                 lblExpectedFinish.Text = Format(DateAdd(DateInterval.Second, dSecondsRemaining, Now), "yyyy-MM-dd HH:mm:ss")
                 lblTimeLeft.Text = UpTimeInText(dSecondsRemaining)
@@ -113,7 +113,7 @@ Public Class frmCopy
                     outStream.Write(buffer, 0, Counter)
                     ' Whole percent, so 512 of 1,000 bytes gives 51. It stays within 0 to 100, the
                     ' progress bar's default range.
-                    dProgress = Math.Round(inStream.Position / lSourceSize * 100)
+                    iProgress = Math.Round(inStream.Position / lSourceSize * 100)
                     Application.DoEvents()
                     ' Cancel is only seen between chunks, and mbOk then stays False.
                     If bStop Then Exit While
@@ -144,9 +144,9 @@ Public Class frmCopy
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
-            Me.ProgressBar1.Value = dProgress
-            Me.lblPercentage.Text = dProgress & " %"
-            Me.Text = dProgress & " File Copy"
+            Me.ProgressBar1.Value = iProgress
+            Me.lblPercentage.Text = iProgress & " %"
+            Me.Text = iProgress & " File Copy"
         Catch ex As Exception
             ErrorReporting.WriteToErrorLog(msModuleName, "Timer1_Tick", ex.Message, Erl)
         End Try

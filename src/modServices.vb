@@ -165,30 +165,30 @@ Module modServices
                 End If
             Else
                 '-Run normally from Command Prompt
-                Dim MyProI As New ProcessStartInfo
+                Dim MyStartInfo As New ProcessStartInfo
                 ' With UseShellExecute True, output cannot be redirected, so only the exit code
                 ' comes back.
-                MyProI.UseShellExecute = True
-                MyProI.FileName = sProgram
-                MyProI.Arguments = sParameters
-                MyProI.WindowStyle = ProcessWindowStyle.Normal
-                If WorkingDirectory <> "" Then MyProI.WorkingDirectory = WorkingDirectory
-                Dim MyProp As Process = Process.Start(MyProI)
+                MyStartInfo.UseShellExecute = True
+                MyStartInfo.FileName = sProgram
+                MyStartInfo.Arguments = sParameters
+                MyStartInfo.WindowStyle = ProcessWindowStyle.Normal
+                If WorkingDirectory <> "" Then MyStartInfo.WorkingDirectory = WorkingDirectory
+                Dim MyProcess As Process = Process.Start(MyStartInfo)
                 ' Setting the priority throws if the process has already exited; its exit code is
                 ' still read.
                 Try
-                    MyProp.PriorityClass = ProcessPriorityClass.BelowNormal
+                    MyProcess.PriorityClass = ProcessPriorityClass.BelowNormal
                 Catch ex As Exception
                 End Try
                 If bWait Then
                     If iTimeOut = 0 Then
-                        MyProp.WaitForExit()
+                        MyProcess.WaitForExit()
                     Else
-                        MyProp.WaitForExit(iTimeOut)
+                        MyProcess.WaitForExit(iTimeOut)
                     End If
-                    oResult = MyProp.ExitCode.ToString
+                    oResult = MyProcess.ExitCode.ToString
                 End If
-                MyProp.Dispose()
+                MyProcess.Dispose()
             End If
         Catch ex As Exception
             Debug.Print(ex.Message)

@@ -205,11 +205,11 @@ Module modWindows
         ProcessNameByID = ""
         Try
 
-            Dim proci As System.Diagnostics.Process = Process.GetProcessById(pID)
-            ProcessNameByID = proci.ProcessName
+            Dim proc As System.Diagnostics.Process = Process.GetProcessById(pID)
+            ProcessNameByID = proc.ProcessName
             gsParentName = ProcessNameByID
-            proci.Dispose()
-            proci = Nothing
+            proc.Dispose()
+            proc = Nothing
         Catch ex As Exception
             Call ErrorReporting.WriteToErrorLog(msModuleName, "ProcessNameByID", ex.Message, Erl())
         End Try
